@@ -1,0 +1,200 @@
+Imports PrivavioLibrary
+
+Namespace StartupManagerUI
+Partial Friend Class StartupForm
+    Inherits DevComponents.DotNetBar.Office2007Form
+
+    ''' <summary>
+    ''' Builds Settings &gt; Folders (Program Files, Common Files) and Settings &gt; Windows
+    ''' (Current User and All Users, each with Registry and Files). It expects an empty tree, since
+    ''' later steps reach nodes by position through treee.Nodes(0). An exception is logged and
+    ''' leaves the tree partly built.
+    ''' </summary>
+    Private Sub PopulateTree(ByRef treee As DevComponents.AdvTree.AdvTree)
+        Try
+            Dim MyFont As Font = DirectCast(Control.DefaultFont.Clone, Font)
+            MyFont = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeName(MyFont, "Microsoft Sans Serif")
+            MyFont = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeSize(MyFont, 10)
+            MyFont = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeGdiCharSet(MyFont, CByte(PrivavioLang.currFontChar))
+
+            Dim mrn As DevComponents.AdvTree.NodeCollection
+            Dim nnNew As DevComponents.AdvTree.Node
+
+            nnNew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Settings", "Settings"))
+            nnNew.ImageIndex = 0
+
+            nnNew.Name = "Settings"
+            treee.Nodes.Add(nnNew)
+            mrn = nnNew.Nodes
+
+            Dim streach As DevComponents.AdvTree.Node
+            streach = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Folders", "Folders"))
+            streach.Name = "Folders"
+            streach.ImageExpandedIndex = 2
+            streach.ImageIndex = 1
+
+            mrn.Add(streach)
+
+            Dim nnMew As DevComponents.AdvTree.Node
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Program Files", "Program Files"))
+            nnMew.Name = "Program Files"
+            nnMew.ImageExpandedIndex = 3
+            nnMew.ImageIndex = 3
+            streach.Nodes.Add(nnMew)
+
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Common Files", "Common Files"))
+            nnMew.Name = "Common Files"
+            nnMew.ImageExpandedIndex = 4
+            nnMew.ImageIndex = 4
+            streach.Nodes.Add(nnMew)
+
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Windows", "Windows"))
+            nnMew.Name = "Windows"
+            nnMew.ImageExpandedIndex = 5
+            nnMew.ImageIndex = 5
+            ' Nodes(0) is the Settings node only if the tree had no nodes before this call.
+            ' Windows becomes its second child, after Folders.
+            treee.Nodes(0).Nodes.Add(nnMew)
+
+            mrn = streach.Nodes
+
+            Dim scoped As DevComponents.AdvTree.NodeCollection
+
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Current User", "Current User"))
+            nnMew.Name = "Current User"
+            nnMew.ImageIndex = 3
+            ' Nodes(1) is Windows only because Folders and Windows were added in that order.
+            ' Reordering them would put Current User under Folders.
+            treee.Nodes(0).Nodes(1).Nodes.Add(nnMew)
+
+            scoped = nnMew.Nodes
+
+            Dim yonchan As DevComponents.AdvTree.Node
+            ' The names Registry and Files repeat under All Users. A lookup by Name must start
+            ' from the Current User or All Users node, not the whole tree.
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Registry", "Registry"))
+            yonchan.Name = "Registry"
+            yonchan.ImageExpandedIndex = 2
+            yonchan.ImageIndex = 1
+            scoped.Add(yonchan)
+
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Files", "Files"))
+            yonchan.Name = "Files"
+            yonchan.ImageExpandedIndex = 2
+            yonchan.ImageIndex = 1
+            scoped.Add(yonchan)
+
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("All Users", "All Users"))
+            yonchan.Name = "All Users"
+            yonchan.ImageIndex = 4
+            treee.Nodes(0).Nodes(1).Nodes.Add(yonchan)
+
+            scoped = yonchan.Nodes
+
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Registry", "Registry"))
+            yonchan.Name = "Registry"
+            yonchan.ImageExpandedIndex = 2
+            yonchan.ImageIndex = 1
+            scoped.Add(yonchan)
+
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Files", "Files"))
+            yonchan.Name = "Files"
+            yonchan.ImageExpandedIndex = 2
+            yonchan.ImageIndex = 1
+            scoped.Add(yonchan)
+
+        Catch ex As Exception
+            PrivavioLog.Handle(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs on every tmrCheck tick rather than on selection events. buttonStartApp.Enabled also
+    ''' records the last state applied, so buttons are only rewritten when that state changes.
+    ''' </summary>
+    Private Sub UpdateButtonStates(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrCheck.Tick
+        Try
+            'enable/disable certain buttons depending on select/no select
+            If ListItems.SelectedItems.Count <= 0 Then
+                ' Clears only when the buttons are still on. Add, Refresh and Exit are left as
+                ' they are.
+                If buttonStartApp.Enabled = True Then
+                    buttonDelete.Enabled = False
+                    buttonEdit.Enabled = False
+                    buttonStartApp.Enabled = False
+                    buttonCopy.Enabled = False
+                End If
+            Else
+                ' Skipped only when exactly one item is selected and Start is already on. The
+                ' Count > 1 test forces a rewrite for a multi-selection, which turns Edit and
+                ' Start off. Going from several items back to one then finds Start off and turns
+                ' it on again.
+                If buttonStartApp.Enabled = False OrElse ListItems.SelectedItems.Count > 1 Then
+                    buttonDelete.Enabled = True
+                    buttonCopy.Enabled = True
+                    ' Edit and Start act on a single entry, while Delete and Copy accept several.
+                    If ListItems.SelectedItems.Count = 1 Then
+                        buttonEdit.Enabled = True
+                        buttonStartApp.Enabled = True
+                    Else
+                        buttonEdit.Enabled = False
+                        buttonStartApp.Enabled = False
+                    End If
+                End If
+            End If
+
+            'enable the save button if changes are made
+            If ReloadPending = True Then
+                ' Save is only switched on here, never off.
+                buttonSave.Enabled = True
+            End If
+
+        Catch ex As Exception
+            PrivavioLog.Handle(ex)
+        End Try
+    End Sub
+
+    Private Sub ApplyLocalizedText()
+        Try
+            buttonStartApp.Text = PrivavioLang.lang.GetValue("buttonStartApp", "Start Application")
+            buttonAdd.Text = PrivavioLang.lang.GetValue("buttonAdd", "Add")
+            buttonEdit.Text = PrivavioLang.lang.GetValue("buttonEdit", "Edit")
+            buttonDelete.Text = PrivavioLang.lang.GetValue("buttonDelete", "Delete")
+            buttonSave.Text = PrivavioLang.lang.GetValue("buttonSave", "Save")
+            buttonRefresh.Text = PrivavioLang.lang.GetValue("buttonRefresh", "Refresh")
+            buttonExit.Text = PrivavioLang.lang.GetValue("buttonExit", "Exit")
+            buttonCopy.Text = PrivavioLang.lang.GetValue("buttonCopy", "Copy")
+
+            buttonCopyAll.Text = PrivavioLang.lang.GetValue("buttonCopyAll", "All")
+            ' Copy captions reuse the column header text so they read like the columns. This needs
+            ' at least four columns, and it takes the headers as they are at call time, so headers
+            ' changed later are not picked up. A missing column throws, the exception is logged,
+            ' and the context-menu captions below stay unset.
+            buttonCopyDescription.Text = ListItems.Columns.Item(0).Text
+            buttonCopyName.Text = ListItems.Columns.Item(1).Text
+            buttonCopyPublisher.Text = ListItems.Columns.Item(2).Text
+            buttonCopyTarget.Text = ListItems.Columns.Item(3).Text
+
+            ' Context-menu items use the same keys and defaults as the toolbar buttons, so both
+            ' show the same text.
+            buttonConStartApp.Text = PrivavioLang.lang.GetValue("buttonStartApp", "Start Application")
+            buttonConAdd.Text = PrivavioLang.lang.GetValue("buttonAdd", "Add")
+            buttonConEdit.Text = PrivavioLang.lang.GetValue("buttonEdit", "Edit")
+            buttonConDelete.Text = PrivavioLang.lang.GetValue("buttonDelete", "Delete")
+            buttonConSave.Text = PrivavioLang.lang.GetValue("buttonSave", "Save")
+            buttonConRefresh.Text = PrivavioLang.lang.GetValue("buttonRefresh", "Refresh")
+            buttonConCopy.Text = PrivavioLang.lang.GetValue("buttonCopy", "Copy")
+
+            buttonConCopyAll.Text = PrivavioLang.lang.GetValue("buttonCopyAll", "All")
+            buttonConCopyDescription.Text = ListItems.Columns.Item(0).Text
+            buttonConCopyName.Text = ListItems.Columns.Item(1).Text
+            buttonConCopyPublisher.Text = ListItems.Columns.Item(2).Text
+            buttonConCopyTarget.Text = ListItems.Columns.Item(3).Text
+
+        Catch ex As Exception
+            PrivavioLog.Handle(ex)
+        End Try
+    End Sub
+
+End Class
+End Namespace
