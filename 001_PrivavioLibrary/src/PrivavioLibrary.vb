@@ -13,7 +13,7 @@ Public Class PrivavioINI
     Private Declare Function WritePrivateProfileString1 Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal Appname As Integer, _
     ByVal Keyname As Integer, ByVal keyvalue As Integer, ByVal FileName As String) As Integer
 
-    Private m_File As String 'INI file path
+    Private m_File As String = "" 'INI file path ("" where none is set: Mono cannot pass a Nothing String to a Declare)
 
 
     Public Sub New(ByVal Filename As String)

@@ -13,8 +13,6 @@ Partial Friend Class ProcessExplorerForm
 
     Private fileUtils As PrivavioLibrary.PrivavioFiles
 
-    Private Declare Function LockWindowUpdate Lib "User32" (ByVal p0 As Integer) As Integer
-
     Private WithEvents tmrProc As System.Windows.Forms.Timer
 
     Private Sub TerminateSelectedProcesses()
@@ -66,7 +64,7 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    Private Sub SyncSelectionWithTree()
+    Private Sub SyncSelectionWithTree() Handles ctreeProcess.AfterSelect
         Try
             ' Clears every selection first so that only the tree's process ends up selected.
             For Each item As ListViewItem In listProcess.Items
@@ -82,7 +80,7 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    Private Sub SaveSettingsOnClose(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+    Private Sub SaveSettingsOnClose(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.CurrentUser, EmbeddedAssemblyLoader.DecryptString(9964), EmbeddedAssemblyLoader.DecryptString(9984), PrivavioRegistry.ERegistryValueTypes.REG_SZ)
             PrivavioFormStyles.SaveFormState(Me)
@@ -91,7 +89,7 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
             PrivavioFormStyles.LoadFormState(Me)
             PrivavioLang.InitLanguageFile()
@@ -159,6 +157,7 @@ Partial Friend Class ProcessExplorerForm
                 If column.Index = 0 Then
                     columnItem.BeginGroup = True
                 End If
+                AddHandler columnItem.Click, AddressOf OnMenuItemClick
                 buttonCopy.SubItems.Add(columnItem)
             Next
             ' The context menu gets copies of the buttons, made after their texts and Copy's
@@ -196,7 +195,7 @@ Partial Friend Class ProcessExplorerForm
     Private Sub OnFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
     End Sub
 
-    Private Sub OnSelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles listProcess.SelectedIndexChanged
         Try
             ' This only ever enables buttons. An empty selection leaves them as they were, and
             ' UpdateButtonStates narrows them for a single item.
@@ -215,7 +214,7 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    Private Sub UpdateButtonStates(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub UpdateButtonStates(ByVal sender As Object, ByVal e As MouseEventArgs) Handles listProcess.MouseUp
         Try
             ' With several items selected, only Search Online is turned off. Advanced and
             ' Terminate keep the state from the last single selection.

@@ -5,7 +5,7 @@ Partial Friend Class ProcessExplorerForm
     Inherits DevComponents.DotNetBar.Office2007Form
     Private _fileUtils As PrivavioLibrary.PrivavioFiles
 
-    Private Sub OnMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonRefresh.Click, buttonTerminate.Click, buttonAdvanced.Click, buttonSearchOnline.Click, buttonSelectAll.Click, buttonCopy.Click, buttonCopyAll.Click, buttonExit.Click, buttonConCopyAll.Click, buttonConCopyDescription.Click, buttonConCopyName.Click, buttonConCopyPublisher.Click, buttonConCopyTarget.Click
         Try
             Dim item As DevComponents.DotNetBar.ButtonItem = CType(sender, DevComponents.DotNetBar.ButtonItem)
 
@@ -37,8 +37,8 @@ Partial Friend Class ProcessExplorerForm
                             End If
                         Next
                     Case "buttonTerminate"
-                        ' Ending a process is deferred to tmrClose rather than done here.
-                        tmrClose.Enabled = True
+                        ' Ends the selected processes.
+                        TerminateSelectedProcesses()
                     Case "buttonMenuAll"
 
                         For Each I As ListViewItem In Me.listProcess.Items
@@ -106,7 +106,7 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    Private Sub RefreshProcessList(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub RefreshProcessList(ByVal sender As Object, ByVal e As EventArgs) Handles tmrProc.Tick
         Try
             ' The timer is stopped so a slow refresh cannot be re-entered by the next tick. The
             ' Finally block restarts it even when the refresh fails.
@@ -304,7 +304,7 @@ Partial Friend Class ProcessExplorerForm
 
     End Sub
     Public Delegate Sub ListItemAddHandler(ByVal listView As PrivavioProcessViewer.NewListView, ByVal imageKey As String, ByVal largeIcon As Icon, ByVal smallIcon As Icon)
-    Private Sub OnItemActivated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnItemActivated(ByVal sender As Object, ByVal e As EventArgs) Handles listProcess.ItemActivate
         Try
             ' Activation with nothing selected is ignored.
             If Me.listProcess.SelectedItems.Count = 0 Then
@@ -318,7 +318,7 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    Private Sub CenterLoadingPanel(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CenterLoadingPanel(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Resize
         Try
             ' The / operator gives a Double, and CInt rounds it to the nearest pixel.
             Me.picLoading.Location = New Point(CInt((((Me.Width / 2) - (Me.picLoading.Width / 2)))), CInt((((Me.Height / 2) - (Me.picLoading.Height / 2)))))
@@ -328,7 +328,7 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    Private Sub CenterTerminatingPanel(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CenterTerminatingPanel(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Resize
         Try
             Me.picTerminating.Location = New Point((CInt((((Me.Width / 2) - (Me.picTerminating.Width / 2))))), CInt((((Me.Height / 2) - (Me.picTerminating.Height / 2)))))
         Catch ex As Exception

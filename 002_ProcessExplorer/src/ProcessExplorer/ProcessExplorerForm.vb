@@ -110,6 +110,7 @@ Partial Friend Class ProcessExplorerForm
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        fileUtils = FileScan : _fileUtils = FileScan
     End Sub
 
     'Form overrides dispose to clean up the component list.

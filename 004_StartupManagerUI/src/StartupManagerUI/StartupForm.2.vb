@@ -4,7 +4,7 @@ Namespace StartupManagerUI
 Partial Friend Class StartupForm
     Inherits DevComponents.DotNetBar.Office2007Form
 
-    Private Sub LoadForm(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub LoadForm(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Dim hidePrefix As String
             PrivavioLibrary.PrivavioLang.InitLanguageFile()

@@ -13,7 +13,7 @@ Partial Friend Class StartupForm
     ''' with Privavio64bit.x64BitMode False, then again through the recursive call with it True,
     ''' adding to the same list.
     ''' </summary>
-    Private Sub LoadNodeItems(ByVal sender As Object, ByVal e As DevComponents.AdvTree.TreeNodeMouseEventArgs)
+    Private Sub LoadNodeItems(ByVal sender As Object, ByVal e As DevComponents.AdvTree.TreeNodeMouseEventArgs) Handles treeSections.NodeClick
         Dim b As Boolean
 
         Try

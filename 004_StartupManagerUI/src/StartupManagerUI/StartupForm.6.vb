@@ -9,7 +9,11 @@ Partial Friend Class StartupForm
 
     Public Delegate Sub PopulateListViewDelegate(LIVW As PrivavioStartupManager.NewListView, PrivavioStartupFolderPath As String, FullFileIcon As Drawing.Icon, LinkIcon As Drawing.Icon)
 
-    Private Sub OnItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
+        buttonStartApp.Click, buttonAdd.Click, buttonEdit.Click, buttonCopy.Click, buttonCopyAll.Click, buttonCopyDescription.Click,
+        buttonCopyName.Click, buttonCopyPublisher.Click, buttonCopyTarget.Click, buttonDelete.Click, buttonSave.Click, buttonRefresh.Click, buttonExit.Click,
+        buttonConStartApp.Click, buttonConAdd.Click, buttonConEdit.Click, buttonConCopy.Click, buttonConCopyAll.Click, buttonConCopyDescription.Click,
+        buttonConCopyName.Click, buttonConCopyPublisher.Click, buttonConCopyTarget.Click, buttonConDelete.Click, buttonConSave.Click, buttonConRefresh.Click
         Dim btn As ButtonItem
         Dim curLVItem As ListViewItem
         Dim TargetPath As String
@@ -84,7 +88,7 @@ Partial Friend Class StartupForm
                         End If
                     Next
 
-                Case buttonConCopyName.Name, buttonConCopyName.Name
+                Case buttonCopyName.Name, buttonConCopyName.Name
                     CopySelectedItems(1)
 
                 Case buttonCopyDescription.Name, buttonConCopyDescription.Name
@@ -282,7 +286,7 @@ Partial Friend Class StartupForm
     ''' <summary>
     ''' Handles check changes in the list, recording them only when the form is idle.
     ''' </summary>
-    Private Sub OnItemChecked(ByVal sender As Object, ByVal e As ItemCheckedEventArgs)
+    Private Sub OnItemChecked(ByVal sender As Object, ByVal e As ItemCheckedEventArgs) Handles ListItems.ItemChecked
         Try
             ' Only user check changes made while idle are recorded. Tag "$1" marks the row as
             ' changed and ReloadPending flags that a reload is due.

@@ -275,7 +275,7 @@ Partial Friend Class StartupForm
     ''' <summary>
     ''' The window state is saved each time the form closes.
     ''' </summary>
-    Private Sub HandleFormClosing(ByVal e As Object, ByVal m As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub HandleFormClosing(ByVal e As Object, ByVal m As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         PrivavioFormStyles.SaveFormState(Me)
     End Sub
 #End Region

@@ -1,0 +1,21 @@
+''' <summary>Hands over to the downloaded update program.</summary>
+Public Class RegistryHelper
+
+    Public Structure RegistryState
+        Public StrFilename As String
+    End Structure
+
+    ''' <summary>Starts the program named by StrFilename in the application folder and waits for it to end; True when it ran.</summary>
+    Public Shared Function RunAndWait(ByVal State As RegistryState) As Boolean
+        Try
+            Using proc As Process = Process.Start(UpdateContext.UpdatePackage.Info.DirectoryPath & State.StrFilename)
+                proc.WaitForExit()
+            End Using
+            Return True
+        Catch ex As Exception
+            PrivavioLibrary.PrivavioLog.Handle(ex)
+        End Try
+        Return False
+    End Function
+
+End Class

@@ -1,0 +1,471 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports PrivavioLibrary
+Imports StartupEntries
+Imports StartupManagerUI
+Imports Xunit
+Imports Node = DevComponents.AdvTree.Node
+
+''' <summary>Jobs S1-S9 of the startup manager (004), driven through its own window and dialog.</summary>
+Public Class StartupManagerTests
+
+    Private Shared ReadOnly FormsObject As Object = GetType(StartupForm).Assembly.GetType("My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing)
+    Private Shared ReadOnly FormsProperty As PropertyInfo = FormsObject.GetType().GetProperty("StartupForm")
+
+    ''' <summary>The My.Forms default instance of StartupForm, shown, so Load has run.</summary>
+    Private Shared Function OpenForm() As StartupForm
+        Dim f As StartupForm = CType(FormsProperty.GetValue(FormsObject), StartupForm)
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Private Shared Sub CloseForm()
+        FormsProperty.SetValue(FormsObject, Nothing)
+    End Sub
+
+    Private Shared Sub Click(ByVal item As DevComponents.DotNetBar.ButtonItem)
+        item.View.PerformClick()
+    End Sub
+
+    Private Shared Function Field(ByVal f As StartupForm, ByVal name As String) As Object
+        Return GetType(StartupForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    ''' <summary>A row as the loaders make them: Name, text, then columns 1-3, in the "Shell" group.</summary>
+    Private Shared Function AddRow(ByVal f As StartupForm, ByVal name As String, ParamArray cols() As String) As ListViewItem
+        Dim item As ListViewItem = f.ListItems.Items.Add(name, cols(0), "")
+        For i As Integer = 1 To 3
+            item.SubItems.Add(cols(i))
+        Next
+        item.Group = f.ListItems.Groups("Shell")
+        Return item
+    End Function
+
+    Private Shared Sub PumpUntil(ByVal done As Func(Of Boolean))
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Do Until done() OrElse clock.ElapsedMilliseconds > 10000
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Assert.True(done(), "timed out")
+    End Sub
+
+    ''' <summary>Runs act on the first shown form of type T (named name, if given), from a timer that ticks inside the modal loop.</summary>
+    Private Shared Sub WhenShown(Of T As Form)(ByVal act As Action(Of T), Optional ByVal name As String = Nothing)
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim fo As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(o) o.Visible AndAlso (name Is Nothing OrElse o.GetType().Name = name))
+                                If fo IsNot Nothing Then
+                                    tm.Stop()
+                                    act(fo)
+                                End If
+                            End Sub
+        tm.Start()
+    End Sub
+
+    ''' <summary>Answers the next message box (MsgBox shows Mono's MessageBoxForm) with the given button.</summary>
+    Private Shared Sub AnswerMessageBox(ByVal answer As DialogResult)
+        WhenShown(Of Form)(Sub(box) box.DialogResult = answer, "MessageBoxForm")
+    End Sub
+
+    Private Shared Function NodeNames(ByVal nodes As TreeNodeCollection) As String
+        Return String.Join(",", nodes.Cast(Of TreeNode).Select(Function(n) n.Name & If(n.Nodes.Count > 0, "(" & NodeNames(n.Nodes) & ")", "")))
+    End Function
+
+    Private Shared Iterator Function AllNodes(ByVal nodes As TreeNodeCollection) As IEnumerable(Of Node)
+        For Each n As TreeNode In nodes
+            Yield CType(n.Tag, Node)
+            For Each c As Node In AllNodes(n.Nodes)
+                Yield c
+            Next
+        Next
+    End Function
+
+    ''' <summary>What every finished LoadNodeItems leaves: an empty, sorted list, Icon101 re-added, the counts shown.</summary>
+    Private Shared Sub AssertLoaded(ByVal f As StartupForm, ByVal rows As Integer)
+        Assert.Equal(rows, f.ListItems.Items.Count)
+        Assert.Equal(1, f.imgStSmall.Images.Count)
+        Assert.Equal(SortOrder.Ascending, f.ListItems.Sorting)
+        Assert.StartsWith(rows & " ", f.SectionLabels(0).Text)
+        Assert.StartsWith(rows & " ", f.labelStatus.Text)
+        Assert.True(CBool(Field(f, "IsIdle")))
+    End Sub
+
+    <Fact>
+    Public Sub S1_WindowOpensWithTreeColumnsGroupsAndFirstNodeLoaded()
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim app As Object = Activator.CreateInstance(GetType(StartupForm).Assembly.GetType("My.MyApplication"), True)
+            app.GetType().GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, Nothing)
+            Assert.Same(f, app.GetType().GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(app))
+            Assert.Equal("Settings(Folders(Program Files,Common Files),Windows(Current User(Registry,Files),All Users(Registry,Files)))", NodeNames(f.treeSections.Tree.Nodes))
+            Assert.Equal(4, f.ListItems.Columns.Count)
+            Assert.Equal({"Personality", "Windows Version", "MSConfig50", "SOFTWARE\Software 64 bit", "Special", "External", "userinit", "Shell"}, f.ListItems.Groups.Cast(Of ListViewGroup).Select(Function(g) g.Name))
+            Assert.Equal("Settings", f.treeSections.SelectedNode.Name)
+            AssertLoaded(f, 0)
+            Assert.True(f.tmrCheck.Enabled)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S2_EveryNodeClickRunsLoadNodeItemsToItsEnd()
+        Try
+            Dim f As StartupForm = OpenForm()
+            For Each n As Node In AllNodes(f.treeSections.Tree.Nodes).ToList()
+                AddRow(f, "old", "a", "b", "c", "d")
+                f.imgStSmall.Images.Add(New Bitmap(16, 16))
+                n.RaiseClick()
+                AssertLoaded(f, 0)
+            Next
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S2_CaseNamedNodeListsWinlogonValuesAndStopsAtTheRefusedGuards()
+        Const winlogon As String = "Software\Microsoft\Windows NT\CurrentVersion\Winlogon"
+        Const run As String = "Software\Microsoft\Windows\CurrentVersion\Run"
+        Registry.CurrentUser.CreateSubKey(winlogon).SetValue("S2Shell", "/no/such/shell.exe")
+        Registry.CurrentUser.CreateSubKey(run).SetValue("S2Run", "/no/such/run.exe")
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim runKey As New Node("run") With {.Name = "RunKey"}
+            f.treeSections.Nodes(0).Nodes.Add(runKey)
+            runKey.RaiseClick()
+            ' ScanRegistryKey runs twice, each time over HKCU's Winlogon key; AddRegistryValues's HKCU
+            ' Run value stops at AddStartupItem's refused guard, as do the two shortcut loaders.
+            Dim rows = f.ListItems.Items.Cast(Of ListViewItem).Where(Function(r) r.SubItems(1).Text = "S2Shell").ToList()
+            Assert.Equal(2, rows.Count)
+            Assert.All(rows, Sub(r) Assert.Equal("Shell", r.Group.Name))
+            Assert.Contains(rows, Function(r) r.Name.StartsWith("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run_S2Shell|"))
+            Assert.DoesNotContain(f.ListItems.Items.Cast(Of ListViewItem), Function(r) r.Text = "S2Run" OrElse r.SubItems(1).Text = "S2Run")
+            AssertLoaded(f, f.ListItems.Items.Count)
+        Finally
+            CloseForm()
+            Registry.CurrentUser.OpenSubKey(winlogon, True).DeleteValue("S2Shell")
+            Registry.CurrentUser.OpenSubKey(run, True).DeleteValue("S2Run")
+        End Try
+    End Sub
+
+    ''' <summary>Clicks Add, lets the dialog set itself up, then runs act on it; returns the dialog.</summary>
+    Private Shared Function AddDialog(ByVal f As StartupForm, ByVal act As Action(Of AddStartupForm)) As AddStartupForm
+        Dim dlg As AddStartupForm = Nothing
+        WhenShown(Of AddStartupForm)(Sub(d)
+                                         dlg = d
+                                         act(d)
+                                     End Sub)
+        Click(f.buttonAdd)
+        Assert.NotNull(dlg)
+        Assert.False(dlg.Visible)
+        Return dlg
+    End Function
+
+    <Fact>
+    Public Sub S3_AddWithContextMenuTargetWritesTheValueAndStopsAtTheGuard()
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim dlg = AddDialog(f, Sub(d)
+                                       Assert.False(d.IsEditMode)
+                                       Assert.True(d.cmbStart.Enabled)
+                                       d.cmbStart.SelectedIndex = 2
+                                       d.txtItemName.Text = "S3Item"
+                                       d.txtPathToExe.Text = "/opt/s3.exe"
+                                       d.OKButton.PerformClick()
+                                   End Sub)
+            Assert.True(dlg.Saved)
+            Assert.Equal("/opt/s3.exe", Registry.CurrentUser.OpenSubKey("*\shell").GetValue("S3Item"))
+            Assert.Equal(0, f.ListItems.Items.Count)
+        Finally
+            CloseForm()
+            Registry.CurrentUser.DeleteSubKeyTree("*", False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S3_AddWithStartupFolderTargetLogsTheShortcutErrorAndIsNotSaved()
+        Dim log As String = Path.GetFullPath("{22958}")
+        Dim before As Integer = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim stillOpen As Boolean
+            Dim dlg = AddDialog(f, Sub(d)
+                                       d.cmbStart.SelectedIndex = 0
+                                       d.txtItemName.Text = "S3Link"
+                                       d.txtPathToExe.Text = "/opt/s3.exe"
+                                       d.OKButton.PerformClick()
+                                       stillOpen = d.Visible
+                                       d.CancelButton_Renamed.PerformClick()
+                                   End Sub)
+            Assert.True(stillOpen)
+            Assert.False(dlg.Saved)
+            Assert.Contains(File.ReadAllLines(log).Skip(before), Function(l) l.Contains("Exception"))
+            Assert.False(File.Exists(Path.Combine(f.Folders.StartUp, "S3Link.lnk")))
+            Assert.Equal(0, f.ListItems.Items.Count)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S3_BrowseFillsThePathAndTheNameFromVersionInfo()
+        Dim exe As String = GetType(StartupForm).Assembly.Location
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim seen As String = Nothing
+            AddDialog(f, Sub(d)
+                             WhenShown(Of Form)(Sub(box)
+                                                    Dim all = Descendants(box).ToList()
+                                                    all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = exe
+                                                    all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                                End Sub, "DialogForm")
+                             d.btnSelectFolder.PerformClick()
+                             seen = d.txtPathToExe.Text & "|" & d.txtItemName.Text
+                             d.CancelButton_Renamed.PerformClick()
+                         End Sub)
+            Assert.Equal(exe & "|PrivavioStartupManager", seen)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    Private Shared Iterator Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
+        For Each child As Control In c.Controls
+            Yield child
+            For Each d As Control In Descendants(child)
+                Yield d
+            Next
+        Next
+    End Function
+
+    <Fact>
+    Public Sub S3_CancelClosesTheDialogWithoutSaving()
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim dlg = AddDialog(f, Sub(d)
+                                       d.cmbStart.SelectedIndex = 2
+                                       d.txtItemName.Text = "S3Cancel"
+                                       d.CancelButton_Renamed.PerformClick()
+                                   End Sub)
+            Assert.False(dlg.Saved)
+            Assert.Null(Registry.CurrentUser.OpenSubKey("*\shell"))
+            Assert.False(CBool(Field(f, "IsIdle")))
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S4_EditOpensTheDialogInEditModeForTheSelectedRow()
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "other", "Other", "o", "o", "o")
+            AddRow(f, "HKLM_RunApp:x64", "App", "RunApp", "Co", "Target:/opt/app").Selected = True
+            Dim seen As String = Nothing
+            WhenShown(Of AddStartupForm)(Sub(d)
+                                             seen = String.Join("|", d.IsEditMode, d.cmbStart.Enabled, d.StartupKind, d.ItemName, d.txtItemName.Text, d.RegistryPath, d.OriginalStartLocation)
+                                             d.CancelButton_Renamed.PerformClick()
+                                         End Sub)
+            Click(f.buttonEdit)
+            Assert.Equal("True|False|HKLM|RunApp|RunApp|Software\Microsoft\Windows\CurrentVersion\Run|x64", seen)
+            Assert.Equal(2, f.ListItems.Items.Count)
+            Assert.StartsWith("2 ", f.labelStatus.Text)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S4_EditOfAStartupFolderRowPassesFolderKindAndPath()
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "userstarts_Notes:(HKCU)", "Notes", "Notes.lnk", "Co", "/opt/notes").Selected = True
+            Dim seen As String = Nothing
+            WhenShown(Of AddStartupForm)(Sub(d)
+                                             seen = String.Join("|", d.StartupKind, d.ItemName, d.RegistryHive, d.RegistryPath, d.StartupFolder = f.Folders.StartUp & "\", d.cmbStart.SelectedIndex, d.txtPathToExe.Text)
+                                             d.CancelButton_Renamed.PerformClick()
+                                         End Sub)
+            Click(f.buttonConEdit)
+            Assert.Equal("HKCU|Notes|HKEY_CURRENT_USER|Software\Microsoft\Windows\CurrentVersion\Explorer\User Shell Folders|True|1|/opt/notes", seen)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S5_DeleteAsksThenRemovesTheRowsByTheirHiddenMarkers()
+        Const key As String = "{5432}"
+        Registry.CurrentUser.CreateSubKey(key).SetValue("5368}", "x")
+        Try
+            Dim f As StartupForm = OpenForm()
+            ' k is the text after the first character of marker {5368}, up to marker {5374}.
+            ' {6586} sends a row to RemoveFile in the common startup folder; {5380} with {5394} and
+            ' {6044} to DeleteValue(HKEY_CURRENT_USER, {5432}, k).
+            Dim file As String = f.Folders.CommonStartUp & "{6600}5368}"
+            IO.File.WriteAllText(file, "")
+            AddRow(f, "{5368}{5374}{6586}", "File", "1", "2", "3").Selected = True
+            AddRow(f, "{5368}{5374}{5380}{5394}{6044}", "Reg", "1", "2", "3").Selected = True
+            AddRow(f, "kept", "Kept", "1", "2", "3")
+            PumpUntil(Function() f.buttonDelete.Enabled)
+            AnswerMessageBox(DialogResult.Yes)
+            Click(f.buttonDelete)
+            Assert.False(IO.File.Exists(file))
+            Assert.Null(Registry.CurrentUser.OpenSubKey(key).GetValue("5368}"))
+            Assert.Equal({"kept"}, f.ListItems.Items.Cast(Of ListViewItem).Select(Function(r) r.Name))
+            Assert.StartsWith("1 ", f.labelStatus.Text)
+            Assert.True(CBool(Field(f, "IsIdle")))
+        Finally
+            CloseForm()
+            Registry.CurrentUser.DeleteSubKeyTree(key, False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S5_DeleteAnsweredNoKeepsEverything()
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "{5368}{5374}{6606}", "File", "1", "2", "3").Selected = True
+            AnswerMessageBox(DialogResult.No)
+            Click(f.buttonConDelete)
+            Assert.Equal(1, f.ListItems.Items.Count)
+            Assert.False(CBool(Field(f, "IsIdle")))
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S6_SaveStopsAtItsRefusedGuard()
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim row As ListViewItem = AddRow(f, "row", "Row", "1", "2", "3")
+            row.Checked = True
+            Assert.Equal("$1", row.Tag)
+            PumpUntil(Function() f.buttonSave.Enabled)
+            Click(f.buttonSave)
+            Assert.False(f.buttonSave.Enabled)
+            Assert.Equal("$1", row.Tag)
+            Assert.True(CBool(Field(f, "ReloadPending")))
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S7_StartLaunchesTheSelectedRowsTarget()
+        Dim marker As String = Path.Combine(Path.GetTempPath(), "s7_" & Guid.NewGuid().ToString("N"))
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "app", "App", "1", "2", "Target:/usr/bin/touch " & marker).Selected = True
+            Click(f.buttonStartApp)
+            PumpUntil(Function() File.Exists(marker))
+        Finally
+            CloseForm()
+            File.Delete(marker)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S8_CopyAllPutsTheSelectedRowsTabSeparated()
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "a", "A", "a1", "a2", "a3").Selected = True
+            AddRow(f, "b", "B", "b1", "b2", "b3")
+            AddRow(f, "c", "C", "c1", "c2", "c3").Selected = True
+            Click(f.buttonCopyAll)
+            Assert.Equal("A" & vbTab & "a1" & vbTab & "a2" & vbTab & "a3" & vbCrLf & "C" & vbTab & "c1" & vbTab & "c2" & vbTab & "c3", Clipboard.GetText())
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S8_EachCopyColumnPutsThatColumnOfTheSelectedRows()
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "a", "A", "a1", "a2", "a3").Selected = True
+            AddRow(f, "b", "B", "b1", "b2", "b3").Selected = True
+            Dim cases = {(f.buttonCopyDescription, "AB"), (f.buttonCopyName, "a1b1"), (f.buttonConCopyName, "a1b1"), (f.buttonConCopyPublisher, "a2b2"), (f.buttonCopyTarget, "a3b3")}
+            For Each c In cases
+                Clipboard.SetText("-")
+                Click(c.Item1)
+                Assert.Equal(c.Item2, Clipboard.GetText())
+            Next
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S9_RefreshReloadsTheCurrentNode()
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "a", "A", "1", "2", "3")
+            Click(f.buttonConRefresh)
+            AssertLoaded(f, 0)
+            Assert.True(f.buttonRefresh.Enabled)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S9_ButtonTimerEnablesDeleteCopyForAnySelectionAndEditStartForOne()
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim a = AddRow(f, "a", "A", "1", "2", "3")
+            Dim b = AddRow(f, "b", "B", "1", "2", "3")
+            Dim state As Func(Of String) = Function() String.Join(",", f.buttonDelete.Enabled, f.buttonCopy.Enabled, f.buttonEdit.Enabled, f.buttonStartApp.Enabled)
+            ' Right after a load the timer first switches all four off, then follows the selection.
+            PumpUntil(Function() state() = "False,False,False,False")
+            a.Selected = True
+            PumpUntil(Function() state() = "True,True,True,True")
+            b.Selected = True
+            PumpUntil(Function() state() = "True,True,False,False")
+            b.Selected = False
+            PumpUntil(Function() state() = "True,True,True,True")
+            a.Selected = False
+            PumpUntil(Function() state() = "False,False,False,False")
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S9_ClosingStopsAtSaveFormStatesRefusedGuard()
+        Dim f As StartupForm = OpenForm()
+        Dim closing As Boolean
+        AddHandler f.FormClosing, Sub() closing = True
+        f.Close()
+        Assert.True(closing)
+        Assert.True(f.IsDisposed)
+        Assert.True(String.IsNullOrEmpty(PrivavioSettings.GetPrivavioSettingString(PrivavioSettings.sUser.Current, "cMain_FormState")))
+        CloseForm()
+    End Sub
+
+    ''' <summary>Exit ends the whole process, so it runs in a child xunit run of this same test.</summary>
+    <Fact>
+    Public Sub S9_ExitEndsTheProgram()
+        If Environment.GetEnvironmentVariable("STARTUP_MANAGER_EXIT_CHILD") = "1" Then
+            Click(OpenForm().buttonExit)
+            Return
+        End If
+        Dim psi As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" -noshadow -method Tests.StartupManagerTests.S9_ExitEndsTheProgram", Environment.GetCommandLineArgs()(0), GetType(StartupManagerTests).Assembly.Location)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        psi.EnvironmentVariables("STARTUP_MANAGER_EXIT_CHILD") = "1"
+        Using p As Process = Process.Start(psi)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            Assert.True(p.WaitForExit(60000))
+            Assert.Equal(1, p.ExitCode)
+            Assert.Contains("Starting", output)
+            Assert.DoesNotContain("Finished", output)
+        End Using
+    End Sub
+
+End Class
