@@ -10,8 +10,8 @@ Imports System.Drawing
 Public Class PrivavioFiles
     
     Public Shared spec As New SpecialFolders
-    Public reg As PrivavioRegistry
-    Public ShreddFiles As PrivavioShredd
+    Public reg As New PrivavioRegistry
+    Public ShreddFiles As New PrivavioShredd
 
     Public sByteText As String
     Public sKilobyteText As String
