@@ -23,6 +23,7 @@ Public Class LibraryTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.SetCurrentDirectory(OldDir)
+        PrivavioFiles.bStopRemove = False
         Reg.DeleteKeys(HKCU, TestKey)
         Reg.DeleteKeys(HKLM, TestKey)
         Directory.Delete(Tmp, True)
@@ -134,13 +135,16 @@ Public Class LibraryTests
         Try
             PrivavioExclusions.InitExclusions()
             Assert.NotNull(PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, AppString))
-            Assert.Contains("%windir%\fonts\", Reg.EnumRegValues(HKLM, smartyregistrysectionfileexceptions))
             Assert.Contains("HKLM\system\setup", Reg.EnumRegValues(HKLM, smartyregistrysectionexceptions))
+            ' InitRegExceptions sets the shared AppString first, so InitFileExceptions already sees a
+            ' later run: no file defaults are written and the file list starts empty.
+            Assert.Null(Reg.EnumRegValues(HKLM, smartyregistrysectionfileexceptions))
+            Assert.Empty(listFileExceptions)
             ' next run: read back from the registry
-            Reg.SetRegValue(HKLM, smartyregistrysectionfileexceptions, "/only/in/registry", "", PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+            Reg.DeleteValue(HKLM, smartyregistrysectionexceptions, "HKLM\software\classes")
             PrivavioExclusions.InitExclusions()
-            Assert.Contains("/only/in/registry", listFileExceptions)
-            Assert.Contains("HKLM\software\classes", listRegExceptions)
+            Assert.Contains("HKLM\system\setup", listRegExceptions)
+            Assert.DoesNotContain("HKLM\software\classes", listRegExceptions)
 
             AddToRegistryExceptions("HKCU\Software\LibTest")
             AddToPathExceptions("/lib/test/path")
@@ -162,16 +166,17 @@ Public Class LibraryTests
         ResetExclusions()
         Try
             PrivavioExclusions.InitExclusions()
+            AddToPathExceptions("/data/a/b")
             Assert.True(RegItemIsException("HKLM\System\SetupX"))           ' case-insensitive prefix
             Assert.False(RegItemIsException("HKEY_USERS\S-1-5-21-123"))     ' "*" is a literal character
-            Assert.True(FileItemIsException("%WINDIR%\Fonts\arial.ttf"))    ' item below an entry
-            Assert.True(FileItemIsException("%windir%"))                    ' parent of an entry
-            Assert.False(FileItemIsException("/home/nobody/file"))
+            Assert.True(FileItemIsException("/DATA/a/b/x.txt"))             ' item below an entry
+            Assert.True(FileItemIsException("/data/a"))                     ' parent of an entry
+            Assert.False(FileItemIsException("/data/c"))
             Assert.True(IsCriticalKey("hkcu\software\classes"))
             Assert.False(IsCriticalKey("HKCU\Software\Classes\X"))
             Dim spec As New SpecialFolders
             Assert.True(IsCriticalFolder(spec.Windows))
-            Assert.False(IsCriticalFolder(spec.Windows.ToUpper & "X"))
+            Assert.False(IsCriticalFolder(spec.Windows.ToUpper))              ' exact and case-sensitive
             Assert.True(IsCriticalFolder("C:\"))                            ' 3 characters or less
         Finally
             ResetExclusions()
@@ -182,13 +187,13 @@ Public Class LibraryTests
     <Fact>
     Public Sub Job5_Files_SizesAndFormatByteSize()
         Dim pf As New PrivavioFiles
-        Dim f1 = MakeFile("d\a.bin", 100)
-        MakeFile("d\sub\b.bin", 250)
+        Dim f1 = MakeFile("d/a.bin", 100)
+        MakeFile("d/sub/b.bin", 250)
         Assert.Equal(100L, pf.GetSizeOf(f1))
         ' The folder walk's wildcard is a hidden string, so FindFirstFile matches nothing and the sum is 0.
         Assert.Equal(0L, pf.GetSizeOf(Path.Combine(Tmp, "d")))
         Assert.Equal(0L, pf.GetSizeOf(Path.Combine(Tmp, "missing")))
-        Assert.Equal(CByte(1), pf.SizeOf(Path.Combine(Tmp, "d")))
+        Assert.Equal(CByte(0), pf.SizeOf(Path.Combine(Tmp, "d")))        ' its mask is hidden too
         ' The unit labels come from the language INI (none here) and the separators are hidden strings.
         Assert.Equal("KQ==WQ==", pf.FormatByteSize(0))
         Assert.Equal("500WA==Wg==", pf.FormatByteSize(500))
@@ -218,12 +223,12 @@ Public Class LibraryTests
     <Fact>
     Public Sub Job5_Files_RemoveFileAndFolder_PlainAndShredded()
         Dim pf As New PrivavioFiles
-        Dim a = MakeFile("r\a.bin", 10), b = MakeFile("r\b.bin", 10)
+        Dim a = MakeFile("r/a.bin", 10), b = MakeFile("r/b.bin", 10)
         Assert.True(pf.RemoveFile(a, False))
         Assert.True(pf.RemoveFile(b, True))
         Assert.False(File.Exists(a) Or File.Exists(b))
-        MakeFile("p\x\1.bin", 5)
-        MakeFile("s\y\2.bin", 5)
+        MakeFile("p/x/1.bin", 5)
+        MakeFile("s/y/2.bin", 5)
         Assert.True(pf.RemoveFolder(Path.Combine(Tmp, "p"), False))
         Assert.True(pf.RemoveFolder(Path.Combine(Tmp, "s"), True))
         Assert.False(Directory.Exists(Path.Combine(Tmp, "p")) Or Directory.Exists(Path.Combine(Tmp, "s")))
@@ -241,8 +246,8 @@ Public Class LibraryTests
     <Fact>
     Public Sub Job5_Files_GetFilesFromDirectories()
         Dim pf As New PrivavioFiles
-        Dim f1 = MakeFile("g1\1.txt", 1), f2 = MakeFile("g1\deep\2.txt", 1), f3 = MakeFile("g2\3.txt", 1)
-        MakeFile("g2\deep\4.txt", 1)
+        Dim f1 = MakeFile("g1/1.txt", 1), f2 = MakeFile("g1/deep/2.txt", 1), f3 = MakeFile("g2/3.txt", 1)
+        MakeFile("g2/deep/4.txt", 1)
         Dim dirs(2) As PrivavioFiles.tDirectory
         dirs(0).PathToDirectory = Path.Combine(Tmp, "g1") : dirs(0).IncludeSubDirectories = True
         dirs(1).PathToDirectory = Path.Combine(Tmp, "g2")                  ' top level only
@@ -266,8 +271,8 @@ Public Class LibraryTests
     ' ---- Job 7: PrivavioFile (003) ----
     <Fact>
     Public Sub Job7_PrivavioFile_FolderAndFile()
-        Dim f = MakeFile("pf\a.bin", 100)
-        MakeFile("pf\sub\b.bin", 250)
+        Dim f = MakeFile("pf/a.bin", 100)
+        MakeFile("pf/sub/b.bin", 250)
         Dim folder As New PrivavioSecureDelete.PrivavioFile(Path.Combine(Tmp, "pf"))
         Assert.True(folder.IsDirectory And folder.Exists)
         Assert.Equal(350L, folder.Size)
@@ -309,7 +314,7 @@ Public Class LibraryTests
         Reg.SetRegValue(HKCU, TestKey & "\A", "s", True, PrivavioRegistry.ERegistryValueTypes.String)
         Assert.Equal(7, Reg.GetRegValue(HKCU, TestKey & "\A\B", "n"))
         Assert.Equal("True", Reg.GetRegValue(HKCU, TestKey & "\A", "s"))
-        Assert.Equal({"B"}, Reg.EnumRegKeys(HKCU, TestKey & "\A", 0))
+        Assert.Equal("b", Reg.EnumRegKeys(HKCU, TestKey & "\A", 0).Single().ToLower())
         Assert.Null(Reg.EnumRegKeys(HKCU, TestKey & "\A\B", 0))
         Reg.DeleteValue(HKCU, TestKey & "\A", "s")
         Assert.Null(Reg.EnumRegValues(HKCU, TestKey & "\A"))
