@@ -15,17 +15,9 @@ Public Class ProcessExplorerTests
     Private Shared Function OpenForm() As ProcessExplorerForm
         Dim f As New ProcessExplorerForm()
         f.Show()
-        Pump(Function() f.labelStatus.Text <> "")
+        PumpUntil(Function() f.labelStatus.Text <> "")
         Return f
     End Function
-
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(20)
-        Do Until done() OrElse Date.Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
 
     ''' <summary>Raises a protected On... event method of a control or timer.</summary>
     Private Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
@@ -132,7 +124,6 @@ Public Class ProcessExplorerTests
                                End Sub
             t.Start()
             Raise(f.listProcess, "OnItemActivate", EventArgs.Empty)
-            Pump(Function() True)
         End Using
         Return text
     End Function

@@ -46,15 +46,6 @@ Public Class StartupManagerTests
         Return item
     End Function
 
-    Private Shared Sub PumpUntil(ByVal done As Func(Of Boolean))
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Do Until done() OrElse clock.ElapsedMilliseconds > 10000
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Assert.True(done(), "timed out")
-    End Sub
-
     ''' <summary>Runs act on the first shown form of type T (named name, if given), from a timer that ticks inside the modal loop.</summary>
     Private Shared Sub WhenShown(Of T As Form)(ByVal act As Action(Of T), Optional ByVal name As String = Nothing)
         Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}

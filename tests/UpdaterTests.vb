@@ -27,15 +27,6 @@ Public Class UpdaterTests
         type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
     End Sub
 
-    Private Shared Sub PumpUntil(ByVal done As Func(Of Boolean))
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Do Until done() OrElse clock.ElapsedMilliseconds > 15000
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Assert.True(done(), "timed out")
-    End Sub
-
     ''' <summary>Serves body at /file and 404 elsewhere, on 127.0.0.1 only, for at most the given number of requests.</summary>
     Private Shared Function Serve(ByVal body As Byte(), ByVal requests As Integer, ByRef url As String) As HttpListener
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
