@@ -85,28 +85,23 @@ Public Class PrivavioRegistry
     ''' The value names under the key, or Nothing when the key is missing or holds no values.
     ''' </summary>
     Public Function EnumRegValues(ByVal Root As ERegistryClassConstants, ByVal Key As String) As String()
-        Try
-            Using rk As RegistryKey = OpenKey(Root, Key, False)
-                If rk Is Nothing Then Return Nothing
-                Dim names() As String = rk.GetValueNames()
-                If names.Length = 0 Then Return Nothing
-                Return names
-            End Using
-        Catch ex As Exception
-            Return Nothing
-        End Try
+        Return EnumNames(Root, Key, Function(rk) rk.GetValueNames())
     End Function
 
     ''' <summary>
     ''' The subkey names under the key, or Nothing when the key is missing or has no subkeys.
     ''' </summary>
     Public Function EnumRegKeys(ByVal Root As ERegistryClassConstants, ByVal Key As String, ByVal Index As Integer) As String()
+        Return EnumNames(Root, Key, Function(rk) rk.GetSubKeyNames())
+    End Function
+
+    Private Function EnumNames(ByVal Root As ERegistryClassConstants, ByVal Key As String, ByVal names As Func(Of RegistryKey, String())) As String()
         Try
             Using rk As RegistryKey = OpenKey(Root, Key, False)
                 If rk Is Nothing Then Return Nothing
-                Dim names() As String = rk.GetSubKeyNames()
-                If names.Length = 0 Then Return Nothing
-                Return names
+                Dim found() As String = names(rk)
+                If found.Length = 0 Then Return Nothing
+                Return found
             End Using
         Catch ex As Exception
             Return Nothing
