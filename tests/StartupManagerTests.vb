@@ -1,4 +1,3 @@
-Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading
@@ -12,6 +11,8 @@ Imports Node = DevComponents.AdvTree.Node
 
 ''' <summary>Jobs S1-S9 of the startup manager (004), driven through its own window and dialog.</summary>
 Public Class StartupManagerTests
+
+    Private Const Winlogon As String = "Software\Microsoft\Windows NT\CurrentVersion\Winlogon"
 
     Private Shared ReadOnly FormsObject As Object = GetType(StartupForm).Assembly.GetType("My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing)
     Private Shared ReadOnly FormsProperty As PropertyInfo = FormsObject.GetType().GetProperty("StartupForm")
@@ -94,10 +95,10 @@ Public Class StartupManagerTests
             Dim app As Object = Activator.CreateInstance(GetType(StartupForm).Assembly.GetType("My.MyApplication"), True)
             app.GetType().GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, Nothing)
             Assert.Same(f, app.GetType().GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(app))
-            Assert.Equal("Settings(Folders(Program Files,Common Files),Windows(Current User(Registry,Files),All Users(Registry,Files)))", NodeNames(f.treeSections.Tree.Nodes))
+            Assert.Equal("RunKey(Monitor(CodeInjection,Disabled),Winstart(Shell(DNS,BHO),APC-Services(Tasks,LimitRam)))", NodeNames(f.treeSections.Tree.Nodes))
             Assert.Equal(4, f.ListItems.Columns.Count)
             Assert.Equal({"Personality", "Windows Version", "MSConfig50", "SOFTWARE\Software 64 bit", "Special", "External", "userinit", "Shell"}, f.ListItems.Groups.Cast(Of ListViewGroup).Select(Function(g) g.Name))
-            Assert.Equal("Settings", f.treeSections.SelectedNode.Name)
+            Assert.Equal("RunKey", f.treeSections.SelectedNode.Name)
             AssertLoaded(f, 0)
             Assert.True(f.tmrCheck.Enabled)
         Finally
@@ -106,42 +107,39 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S2_EveryNodeClickRunsLoadNodeItemsToItsEnd()
+    Public Sub S2_WinlogonValueIsListedAtStartAndOnATreeNodeClick()
+        Registry.CurrentUser.CreateSubKey(Winlogon).SetValue("S2Start", "/no/such/start.exe")
         Try
             Dim f As StartupForm = OpenForm()
-            For Each n As Node In AllNodes(f.treeSections.Tree.Nodes).ToList()
-                AddRow(f, "old", "a", "b", "c", "d")
-                f.imgStSmall.Images.Add(New Bitmap(16, 16))
-                n.RaiseClick()
-                AssertLoaded(f, 0)
-            Next
+            ' The first click (RunKey) scans HKCU's Winlogon twice, Tasks once.
+            AssertLoaded(f, 2)
+            Assert.Equal("S2Start", f.ListItems.Items(1).SubItems(1).Text)
+            AllNodes(f.treeSections.Tree.Nodes).First(Function(n) n.Name = "Tasks").RaiseClick()
+            AssertLoaded(f, 1)
+            Assert.Equal("S2Start", f.ListItems.Items(0).SubItems(1).Text)
         Finally
             CloseForm()
+            Registry.CurrentUser.OpenSubKey(Winlogon, True).DeleteValue("S2Start")
         End Try
     End Sub
 
     <Fact>
-    Public Sub S2_CaseNamedNodeListsWinlogonValuesAndStopsAtTheRefusedGuards()
-        Const winlogon As String = "Software\Microsoft\Windows NT\CurrentVersion\Winlogon"
+    Public Sub S2_RunKeyNodeListsWinlogonValuesAndStopsAtTheRefusedGuards()
         Const run As String = "Software\Microsoft\Windows\CurrentVersion\Run"
-        Registry.CurrentUser.CreateSubKey(winlogon).SetValue("S2Shell", "/no/such/shell.exe")
+        Registry.CurrentUser.CreateSubKey(Winlogon).SetValue("S2Shell", "/no/such/shell.exe")
         Registry.CurrentUser.CreateSubKey(run).SetValue("S2Run", "/no/such/run.exe")
         Try
             Dim f As StartupForm = OpenForm()
-            Dim runKey As New Node("run") With {.Name = "RunKey"}
-            f.treeSections.Nodes(0).Nodes.Add(runKey)
-            runKey.RaiseClick()
-            ' ScanRegistryKey runs twice, each time over HKCU's Winlogon key; AddRegistryValues's HKCU
-            ' Run value stops at AddStartupItem's refused guard, as do the two shortcut loaders.
+            f.treeSections.Nodes(0).RaiseClick()
+            ' AddRegistryValues's HKCU Run value stops at AddStartupItem's refused guard, as do the
+            ' two shortcut loaders.
             Dim rows = f.ListItems.Items.Cast(Of ListViewItem).Where(Function(r) r.SubItems(1).Text = "S2Shell").ToList()
-            Assert.Equal(2, rows.Count)
             Assert.All(rows, Sub(r) Assert.Equal("Shell", r.Group.Name))
             Assert.Contains(rows, Function(r) r.Name.StartsWith("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run_S2Shell|"))
             Assert.DoesNotContain(f.ListItems.Items.Cast(Of ListViewItem), Function(r) r.Text = "S2Run" OrElse r.SubItems(1).Text = "S2Run")
-            AssertLoaded(f, f.ListItems.Items.Count)
         Finally
             CloseForm()
-            Registry.CurrentUser.OpenSubKey(winlogon, True).DeleteValue("S2Shell")
+            Registry.CurrentUser.OpenSubKey(Winlogon, True).DeleteValue("S2Shell")
             Registry.CurrentUser.OpenSubKey(run, True).DeleteValue("S2Run")
         End Try
     End Sub

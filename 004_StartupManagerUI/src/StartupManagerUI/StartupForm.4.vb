@@ -5,8 +5,9 @@ Partial Friend Class StartupForm
     Inherits DevComponents.DotNetBar.Office2007Form
 
     ''' <summary>
-    ''' Builds Settings &gt; Folders (Program Files, Common Files) and Settings &gt; Windows
-    ''' (Current User and All Users, each with Registry and Files). It expects an empty tree, since
+    ''' Builds RunKey &gt; Monitor (CodeInjection, Disabled) and RunKey &gt; Winstart (Shell with
+    ''' DNS and BHO, APC-Services with Tasks and LimitRam), one node for each section that
+    ''' LoadNodeItems reads. It expects an empty tree, since
     ''' later steps reach nodes by position through treee.Nodes(0). An exception is logged and
     ''' leaves the tree partly built.
     ''' </summary>
@@ -20,85 +21,83 @@ Partial Friend Class StartupForm
             Dim mrn As DevComponents.AdvTree.NodeCollection
             Dim nnNew As DevComponents.AdvTree.Node
 
-            nnNew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Settings", "Settings"))
+            nnNew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("RunKey", "RunKey"))
             nnNew.ImageIndex = 0
 
-            nnNew.Name = "Settings"
+            nnNew.Name = "RunKey"
             treee.Nodes.Add(nnNew)
             mrn = nnNew.Nodes
 
             Dim streach As DevComponents.AdvTree.Node
-            streach = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Folders", "Folders"))
-            streach.Name = "Folders"
+            streach = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Monitor", "Monitor"))
+            streach.Name = "Monitor"
             streach.ImageExpandedIndex = 2
             streach.ImageIndex = 1
 
             mrn.Add(streach)
 
             Dim nnMew As DevComponents.AdvTree.Node
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Program Files", "Program Files"))
-            nnMew.Name = "Program Files"
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("CodeInjection", "CodeInjection"))
+            nnMew.Name = "CodeInjection"
             nnMew.ImageExpandedIndex = 3
             nnMew.ImageIndex = 3
             streach.Nodes.Add(nnMew)
 
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Common Files", "Common Files"))
-            nnMew.Name = "Common Files"
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Disabled", "Disabled"))
+            nnMew.Name = "Disabled"
             nnMew.ImageExpandedIndex = 4
             nnMew.ImageIndex = 4
             streach.Nodes.Add(nnMew)
 
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Windows", "Windows"))
-            nnMew.Name = "Windows"
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Winstart", "Winstart"))
+            nnMew.Name = "Winstart"
             nnMew.ImageExpandedIndex = 5
             nnMew.ImageIndex = 5
-            ' Nodes(0) is the Settings node only if the tree had no nodes before this call.
-            ' Windows becomes its second child, after Folders.
+            ' Nodes(0) is the RunKey node only if the tree had no nodes before this call.
+            ' Winstart becomes its second child, after Monitor.
             treee.Nodes(0).Nodes.Add(nnMew)
 
             mrn = streach.Nodes
 
             Dim scoped As DevComponents.AdvTree.NodeCollection
 
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Current User", "Current User"))
-            nnMew.Name = "Current User"
+            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Shell", "Shell"))
+            nnMew.Name = "Shell"
             nnMew.ImageIndex = 3
-            ' Nodes(1) is Windows only because Folders and Windows were added in that order.
-            ' Reordering them would put Current User under Folders.
+            ' Nodes(1) is Winstart only because Monitor and Winstart were added in that order.
+            ' Reordering them would put Shell under Monitor.
             treee.Nodes(0).Nodes(1).Nodes.Add(nnMew)
 
             scoped = nnMew.Nodes
 
             Dim yonchan As DevComponents.AdvTree.Node
-            ' The names Registry and Files repeat under All Users. A lookup by Name must start
-            ' from the Current User or All Users node, not the whole tree.
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Registry", "Registry"))
-            yonchan.Name = "Registry"
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("DNS", "DNS"))
+            yonchan.Name = "DNS"
             yonchan.ImageExpandedIndex = 2
             yonchan.ImageIndex = 1
             scoped.Add(yonchan)
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Files", "Files"))
-            yonchan.Name = "Files"
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("BHO", "BHO"))
+            yonchan.Name = "BHO"
             yonchan.ImageExpandedIndex = 2
             yonchan.ImageIndex = 1
             scoped.Add(yonchan)
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("All Users", "All Users"))
-            yonchan.Name = "All Users"
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("APC-Services", "APC-Services"))
+            yonchan.Name = "APC-Services"
             yonchan.ImageIndex = 4
             treee.Nodes(0).Nodes(1).Nodes.Add(yonchan)
 
             scoped = yonchan.Nodes
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Registry", "Registry"))
-            yonchan.Name = "Registry"
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Tasks", "Tasks"))
+            yonchan.Name = "Tasks"
             yonchan.ImageExpandedIndex = 2
             yonchan.ImageIndex = 1
             scoped.Add(yonchan)
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Files", "Files"))
-            yonchan.Name = "Files"
+            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("LimitRam", "LimitRam"))
+            yonchan.Name = "LimitRam"
             yonchan.ImageExpandedIndex = 2
             yonchan.ImageIndex = 1
             scoped.Add(yonchan)
