@@ -75,6 +75,11 @@ Public Class UpdaterTests
             Assert.Equal("", f.lblUpdate.Text)
             Assert.False(CBool(Member(f, "iNeedUpod")))
         End Using
+        Using f As New frmUpdate
+            ' Load runs before the window is shown, where a button can't yet be clicked.
+            CallPrivate(f, GetType(frmUpdate), "frmUpdate_Load", f, EventArgs.Empty)
+            Assert.True(f.tmr2.Enabled)
+        End Using
     End Sub
 
     <Fact>
@@ -223,6 +228,13 @@ Public Class UpdaterTests
             End Using
             Dim missing As New RegistryHelper.RegistryState With {.StrFilename = "\no-such-update.exe"}
             Assert.False(RegistryHelper.RunAndWait(missing))
+            Using f As New frmUpdate
+                SetMember(f, "updType", "-no-such")
+                f.buttonUpdate.Enabled = False
+                CallPrivate(f, GetType(frmUpdate), "RealComplete")
+                Assert.True(f.Visible)
+                Assert.True(f.buttonUpdate.Enabled)
+            End Using
         Finally
             File.Delete(program)
             File.Delete(program & ".ran")

@@ -24,6 +24,7 @@ Public Class PrivavioFile
             End If
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
+            Throw
         End Try
     End Sub
 

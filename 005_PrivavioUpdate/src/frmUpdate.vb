@@ -98,6 +98,11 @@ Public Class frmUpdate
                                 tmr.Enabled = False
                                 pic1.Visible = True
                         End Select
+                    Else
+                        Me.Visible = True
+                        buttonUpdate.Enabled = True
+                        tmr.Enabled = False
+                        pic1.Visible = True
                     End If
                 End If
             End If
@@ -137,7 +142,7 @@ Public Class frmUpdate
             Me.Text = lblUpdate.Text
             PrivavioLibrary.PrivavioLang.LoadFontChar(Me, PrivavioLibrary.PrivavioLang.currFontChar)
             Me.BackColor = Color.White
-            buttonUpdate.PerformClick()
+            buttonUpdate_Click(buttonUpdate, EventArgs.Empty)
         Catch ex As Exception
             PrivavioLibrary.PrivavioLog.Handle(ex)
         End Try
