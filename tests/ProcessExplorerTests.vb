@@ -50,13 +50,22 @@ Public Class ProcessExplorerTests
             Assert.Equal(self.ProcessName, row.Text)
             Assert.Equal(self.Id.ToString(), row.SubItems(1).Text)
             Assert.Equal(ParentOf(self.Id).ToString(), row.SubItems(2).Text)
-            Assert.Equal(Environment.UserName & "\" & Environment.UserDomainName, row.SubItems(3).Text)
+            Assert.Equal(Environment.UserName, row.SubItems(3).Text)
             Assert.Equal(self.MainModule.FileName, row.SubItems(5).Text)
             Assert.NotEqual("", row.SubItems(6).Text)
             Assert.Equal(self.StartTime.ToShortDateString() & " " & self.StartTime.ToShortTimeString(), row.SubItems(7).Text)
-            Dim cpu As Double = Double.Parse(row.SubItems(8).Text)
-            Assert.InRange(cpu, 0.0, 1.0)
+            Assert.InRange(Integer.Parse(row.SubItems(8).Text.TrimEnd(ControlChars.NullChar)), 0, 100)
             Assert.EndsWith(" " & f.listProcess.Items.Count, f.labelStatus.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P1_OwnerColumnShowsTheAccountThatOwnsTheProcess()
+        Using f As ProcessExplorerForm = OpenForm(), other As Process = Process.Start("setpriv", "--reuid=nobody --regid=nogroup --clear-groups sleep 60")
+            PumpUntil(Function() IO.File.ReadAllText("/proc/" & other.Id & "/comm").Trim() = "sleep")
+            TickProcessTimer(f)
+            Assert.Equal("nobody", f.listProcess.Items(KeyOf(other)).SubItems(3).Text)
+            other.Kill()
         End Using
     End Sub
 
@@ -106,6 +115,25 @@ Public Class ProcessExplorerTests
             f.buttonTerminate.View.PerformClick()
             Assert.True(child.WaitForExit(5000))
             Assert.Null(f.listProcess.Items(key))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P3_TerminateGoesOnPastASelectedProcessThatHasAlreadyEnded()
+        Using f As ProcessExplorerForm = OpenForm(), ended As Process = Process.Start("sleep", "60"),
+              running As Process = Process.Start("tail", "--pid=" & Process.GetCurrentProcess().Id & " -f /dev/null")
+            TickProcessTimer(f)
+            Dim endedKey As String = KeyOf(ended), runningKey As String = KeyOf(running)
+            ended.Kill()
+            ended.WaitForExit()
+            ' "sleep" sorts before "tail", so the ended process comes first.
+            SelectOnly(f, endedKey)
+            f.listProcess.Items(runningKey).Selected = True
+            f.buttonTerminate.Name = "buttonTerminate"
+            f.buttonTerminate.View.PerformClick()
+            Assert.True(running.WaitForExit(5000))
+            Assert.Null(f.listProcess.Items(endedKey))
+            Assert.Null(f.listProcess.Items(runningKey))
         End Using
     End Sub
 

@@ -35,21 +35,24 @@ Partial Friend Class ProcessExplorerForm
                 ' The status label is rebuilt for each item and DoEvents lets it repaint between
                 ' kills.
                 lblSplash(0).Text = PrivavioLang.lang.GetValue(EmbeddedAssemblyLoader.DecryptString(9900), EmbeddedAssemblyLoader.DecryptString(9938)) & item.Text & EmbeddedAssemblyLoader.DecryptString(9944) & pid & EmbeddedAssemblyLoader.DecryptString(9952)
-                ' Parse throws on a PID cell that is not a number, and GetProcessById throws once
-                ' the process has gone. Either ends the whole loop in the Catch below.
-                proc = Process.GetProcessById(Integer.Parse(pid))
-                proc.Kill()
-                ' Waits with no timeout, so the UI stays blocked until the process has really
-                ' ended.
-                proc.WaitForExit()
+                ' GetProcessById throws once the process has gone, and Kill throws when it is
+                ' refused. Either is logged for this item alone and the loop goes on.
+                Try
+                    proc = Process.GetProcessById(Integer.Parse(pid))
+                    proc.Kill()
+                    ' Waits with no timeout, so the UI stays blocked until the process has really
+                    ' ended.
+                    proc.WaitForExit()
+                Catch ex As Exception
+                    PrivavioLog.Handle(ex)
+                End Try
                 ' Only rows whose process is confirmed gone are queued for removal.
                 If Not ProcessExists(pid) Then
                     removed.Add(itemName)
                 End If
             Next
             ' Rows are removed after the loop, because removing them while enumerating
-            ' SelectedItems would change that collection. If an exception ends the loop early,
-            ' this step is skipped and even the killed processes keep their rows.
+            ' SelectedItems would change that collection.
             For Each name As String In removed
                 listProcess.Items.Remove(listProcess.Items(name))
             Next
@@ -59,7 +62,7 @@ Partial Friend Class ProcessExplorerForm
             picTerminating.Visible = False
             listProcess.Enabled = True
             Cursor.Current = Cursors.Default
-            listProcess.Items(1).Selected = True
+            If listProcess.Items.Count > 1 Then listProcess.Items(1).Selected = True
             SetButtonsEnabled(True)
         End Try
     End Sub

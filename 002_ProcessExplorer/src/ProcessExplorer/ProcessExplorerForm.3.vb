@@ -143,11 +143,10 @@ Partial Friend Class ProcessExplorerForm
                 item = Me.listProcess.Items(proc.ProcessId().ToString() & "+" & proc.ParentProcessId().ToString())
 
                 If item IsNot Nothing Then
-                    Dim I As ProcessInfo = CType(item.Tag, ProcessInfo)
+                    Dim I As ProcessInfo = proc
 
-                    ' This reads the ProcessInfo stored in the item's Tag when the item was added,
-                    ' not the fresh snapshot entry. Example: a CpuUsage of 0.125 gives CInt(12.5)
-                    ' = 12, because CInt rounds halves to even.
+                    ' This reads the fresh snapshot entry. Example: a CpuUsage of 0.125 gives
+                    ' CInt(12.5) = 12, because CInt rounds halves to even.
                     Dim percent As Integer = CInt(I.CpuUsage() * 100)
 
                     '只在数值不同时才更新
@@ -167,11 +166,12 @@ Partial Friend Class ProcessExplorerForm
 
                 Me.listProcess.Items.Remove(Me.listProcess.Items(s))
                 Me._itemKeys.Remove(s)
-
-                ' The total in the status label only changes here, so it is updated only when at
-                ' least one item is removed.
-                Me.labelStatus.Text = PrivavioLibrary.PrivavioLang.lang.GetValue("StrTotalProcC", "Total process: ") & " " & Me.listProcess.Items.Count.ToString()
+                If Me.ctreeProcess.Visible Then Me.ctreeProcess.Nodes(0).Nodes.RemoveByKey(s)
             Next
+
+            ' The total in the status label is updated on every refresh, after items were added
+            ' and removed.
+            Me.labelStatus.Text = PrivavioLibrary.PrivavioLang.lang.GetValue("StrTotalProcC", "Total process: ") & " " & Me.listProcess.Items.Count.ToString()
         Catch ex As Exception
             PrivavioLibrary.PrivavioLog.Handle(ex)
         Finally
@@ -181,8 +181,9 @@ Partial Friend Class ProcessExplorerForm
 
     Private Sub AddProcessItem(ByVal I As ProcessInfo)
         Try
-            Dim username As String = Environment.UserName
-            Dim domain As String = Environment.UserDomainName
+            Dim username As String = I.OwnerName()
+            ' OwnerName gives the account name alone, without its domain.
+            Dim domain As String = ""
             Dim itemIcon As Short = 0
             Dim hIconLarge As Integer = 0
             Dim hIconSmall As Integer = 0
@@ -233,11 +234,11 @@ Partial Friend Class ProcessExplorerForm
             Dim itemKey As String = I.ProcessId().ToString() & "+" & I.ParentProcessId().ToString()
 
             ' An empty owner is labelled "Services and Ports". Any other owner is shown as the
-            ' current session's user and domain, not the value OwnerName returns.
+            ' account OwnerName returns, after its domain when there is one.
             If I.OwnerName() = "" Then
                 itemName = PrivavioLibrary.PrivavioLang.lang.GetValue("pidServicesAndPorts", "Services and Ports")
             ElseIf Not username = "" And Not domain = "" Then
-                itemName = username & "\" & domain
+                itemName = domain & "\" & username
             ElseIf username <> "" Then
                 itemName = username
             ElseIf domain <> "" Then
@@ -285,20 +286,22 @@ Partial Friend Class ProcessExplorerForm
             itemAdd.SubItems.Add(strFilePath)
             itemAdd.SubItems.Add(_fileUtils.FormatByteSize(CDbl(fileSize)))
 
-            ' A start time in the year 1901 is shown as unknown.
-            If _CreationTime.Year <> 1901 Then
+            ' A start time in the year 1901 or earlier (none read) is shown as unknown.
+            If _CreationTime.Year > 1901 Then
                 itemAdd.SubItems.Add(_CreationTime.ToShortDateString() & " " & _CreationTime.ToShortTimeString())
             Else
                 itemAdd.SubItems.Add(PrivavioLibrary.PrivavioLang.lang.GetValue("pidUnknownTime", "(Unknwon)"))
             End If
 
-            itemAdd.SubItems.Add(I.CpuUsage())
+            itemAdd.SubItems.Add(CInt(I.CpuUsage() * 100).ToString() & Microsoft.VisualBasic.ControlChars.NullChar)
             itemAdd.Tag = I
 
             ' The key is recorded last, so it is added only when every step above succeeded.
             Me._itemKeys.Add(itemKey)
         Catch ex As Exception
             PrivavioLibrary.PrivavioLog.Handle(ex)
+            ' A row already added is taken out again, as its key was not recorded.
+            listProcess.Items.RemoveByKey(I.ProcessId().ToString() & "+" & I.ParentProcessId().ToString())
         Finally
         End Try
 

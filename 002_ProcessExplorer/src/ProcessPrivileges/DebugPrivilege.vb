@@ -34,7 +34,7 @@ Module DebugPrivilege
     ''' The ANSI entry point matches the default string marshalling of Declare.
     ''' </summary>
     Private Declare Function LookupPrivilegeValue Lib "advapi32.dll" Alias "LookupPrivilegeValueA" (ByVal systemName As String, ByVal privilegeName As String, ByRef privilegeLuid As Luid) As Boolean
-    Private Declare Function AdjustTokenPrivileges Lib "advapi32.dll" Alias "AdjustTokenPrivileges" (ByVal tokenHandle As IntPtr, ByVal disableAllPrivileges As Boolean, ByRef newState As TokenPrivileges, ByVal bufferLength As Integer, ByRef previousState As TokenPrivileges, ByVal returnLength As IntPtr) As Boolean
+    Private Declare Function AdjustTokenPrivileges Lib "advapi32.dll" Alias "AdjustTokenPrivileges" (ByVal tokenHandle As IntPtr, ByVal disableAllPrivileges As Boolean, ByRef newState As TokenPrivileges, ByVal bufferLength As Integer, ByRef previousState As TokenPrivileges, ByRef returnLength As Integer) As Boolean
     Private Declare Function CloseHandle Lib "kernel32.dll" Alias "CloseHandle" (ByVal handle As Integer) As Integer
 #End Region
 
@@ -47,6 +47,7 @@ Module DebugPrivilege
         ' // Local Variables
         Dim debugLuid As Luid
         Dim previousPrivileges As TokenPrivileges
+        Dim returnLength As Integer
         Try
             Dim newPrivileges As TokenPrivileges
             Dim processHandle As IntPtr
@@ -69,6 +70,7 @@ Module DebugPrivilege
             ' //Get the LUID for the SE_DEBUG_NAME privilege. 
             If LookupPrivilegeValue(vbNullString, SE_DEBUG_NAME, debugLuid) = False Then
                 ' //Can’t get LUID for Debug Privilege.
+                CloseHandle(tokenHandle)
                 Return False
             End If
 
@@ -79,7 +81,7 @@ Module DebugPrivilege
             newPrivileges.Attributes = SE_PRIVILEGE_ENABLED
 
             'Alter our security token.
-            Dim result As Boolean = AdjustTokenPrivileges(tokenHandle, False, newPrivileges, 0, previousPrivileges, IntPtr.Zero)
+            Dim result As Boolean = AdjustTokenPrivileges(tokenHandle, False, newPrivileges, System.Runtime.InteropServices.Marshal.SizeOf(previousPrivileges), previousPrivileges, returnLength)
 
             'Ok close the handle to our access token and return the result.
             CloseHandle(tokenHandle)
