@@ -107,6 +107,52 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
+    Public Sub S4_EditOfAnAllFilesContextEntryReadsItsCommand()
+        Registry.LocalMachine.CreateSubKey("*\shell\S4Cmd\command").SetValue("", "/opt/s4.exe")
+        Try
+            Using d As New AddStartupForm With {.IsEditMode = True, .StartupKind = "SENDTO_SYSTEM_SHELL_OPTIONS", .RegistryPath = "*\shell\", .ItemName = "S4Cmd"}
+                d.Show()
+                Assert.Equal("/opt/s4.exe", d.txtPathToExe.Text)
+            End Using
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree("*", False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S4_AFailedEditLeavesTheFormRecordingChecksIn32BitMode()
+        Try
+            Dim f As StartupForm = OpenForm()
+            ' No colon after the name, so the edit throws after the row's group switched 64-bit mode on.
+            Dim row As ListViewItem = AddRow(f, "HKLM_RunApp", "App", "RunApp", "Co", "Target:/opt/app")
+            row.Group = f.ListItems.Groups("Special")
+            row.Selected = True
+            PumpUntil(Function() f.buttonEdit.Enabled)
+            Click(f.buttonEdit)
+            Assert.False(Privavio64bit.x64BitMode)
+            row.Checked = True
+            Assert.Equal("$1", row.Tag)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S7_StartOfAMissingTargetIsLoggedAndRestoresTheCursor()
+        Dim log As String = Path.GetFullPath("{22958}")
+        Dim before As Integer = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
+        Try
+            Dim f As StartupForm = OpenForm()
+            AddRow(f, "app", "App", "1", "2", "Target:/no/such/s7.exe").Selected = True
+            Click(f.buttonStartApp)
+            Assert.Contains(File.ReadAllLines(log).Skip(before), Function(l) l.Contains("Exception"))
+            Assert.Equal(Cursors.Default, Cursor.Current)
+        Finally
+            CloseForm()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub S2_WinlogonValueIsListedAtStartAndOnATreeNodeClick()
         Registry.CurrentUser.CreateSubKey(Winlogon).SetValue("S2Start", "/no/such/start.exe")
         Try
@@ -245,7 +291,7 @@ Public Class StartupManagerTests
                                    End Sub)
             Assert.False(dlg.Saved)
             Assert.Null(Registry.CurrentUser.OpenSubKey("*\shell"))
-            Assert.False(CBool(Field(f, "IsIdle")))
+            Assert.True(CBool(Field(f, "IsIdle")))
         Finally
             CloseForm()
         End Try
@@ -259,11 +305,11 @@ Public Class StartupManagerTests
             AddRow(f, "HKLM_RunApp:x64", "App", "RunApp", "Co", "Target:/opt/app").Selected = True
             Dim seen As String = Nothing
             WhenShown(Of AddStartupForm)(Sub(d)
-                                             seen = String.Join("|", d.IsEditMode, d.cmbStart.Enabled, d.StartupKind, d.ItemName, d.txtItemName.Text, d.RegistryPath, d.OriginalStartLocation)
+                                             seen = String.Join("|", d.IsEditMode, d.cmbStart.Enabled, d.StartupKind, d.ItemName, d.txtItemName.Text, d.RegistryPath, d.OriginalStartLocation, d.RegistryHive)
                                              d.CancelButton_Renamed.PerformClick()
                                          End Sub)
             Click(f.buttonEdit)
-            Assert.Equal("True|False|HKLM|RunApp|RunApp|Software\Microsoft\Windows\CurrentVersion\Run|x64", seen)
+            Assert.Equal("True|False|HKLM|RunApp|RunApp|Software\Microsoft\Windows\CurrentVersion\Run|x64|HKEY_LOCAL_MACHINE", seen)
             Assert.Equal(2, f.ListItems.Items.Count)
             Assert.StartsWith("2 ", f.labelStatus.Text)
         Finally
@@ -381,7 +427,7 @@ Public Class StartupManagerTests
             Dim f As StartupForm = OpenForm()
             AddRow(f, "a", "A", "a1", "a2", "a3").Selected = True
             AddRow(f, "b", "B", "b1", "b2", "b3").Selected = True
-            Dim cases = {(f.buttonCopyDescription, "AB"), (f.buttonCopyName, "a1b1"), (f.buttonConCopyName, "a1b1"), (f.buttonConCopyPublisher, "a2b2"), (f.buttonCopyTarget, "a3b3")}
+            Dim cases = {(f.buttonCopyDescription, "A" & vbCrLf & "B"), (f.buttonCopyName, "a1" & vbCrLf & "b1"), (f.buttonConCopyName, "a1" & vbCrLf & "b1"), (f.buttonConCopyPublisher, "a2" & vbCrLf & "b2"), (f.buttonCopyTarget, "a3" & vbCrLf & "b3")}
             For Each c In cases
                 Clipboard.SetText("-")
                 Click(c.Item1)
@@ -416,6 +462,12 @@ Public Class StartupManagerTests
             PumpUntil(Function() state() = "False,False,False,False")
             a.Selected = True
             PumpUntil(Function() state() = "True,True,True,True")
+            b.Selected = True
+            PumpUntil(Function() state() = "True,True,False,False")
+            a.Selected = False
+            b.Selected = False
+            PumpUntil(Function() state() = "False,False,False,False")
+            a.Selected = True
             b.Selected = True
             PumpUntil(Function() state() = "True,True,False,False")
             b.Selected = False

@@ -149,17 +149,17 @@ Friend Class AddStartupForm
             If StartupKind = "SENDTO_SYSTEM_SHELL_OPTIONS" Then
                 txtItemName.Text = ItemName
                 If InStr(RegistryPath, "*\shell\", CompareMethod.Binary) > 0 Then
-                    txtPathToExe.Text = CStr(registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, RegistryPath & "\command" & ItemName, "", Nothing))
+                    txtPathToExe.Text = CStr(registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, RegistryPath & ItemName & "\command", "", Nothing))
                 Else
                     txtPathToExe.Text = CStr(registry.GetRegValue(RegistryHive, RegistryPath, ItemName, Nothing))
                 End If
                 ' If no hive and location pair matches, the combo index is left unchanged.
                 If RegistryHive = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE And OriginalStartLocation = "Drive" Then
-                    cmbStart.SelectedIndex = 3
+                    cmbStart.SelectedIndex = 5
                 ElseIf RegistryHive = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER And OriginalStartLocation = "File" Then
                     cmbStart.SelectedIndex = 2
                 ElseIf RegistryHive = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE And OriginalStartLocation = "Directory" Then
-                    cmbStart.SelectedIndex = 5
+                    cmbStart.SelectedIndex = 3
                 ElseIf RegistryHive = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER And OriginalStartLocation = "Folder" Then
                     cmbStart.SelectedIndex = 4
                 End If

@@ -108,16 +108,17 @@ Partial Friend Class StartupForm
     End Sub
 
     ''' <summary>
-    ''' Runs on every tmrCheck tick rather than on selection events. buttonStartApp.Enabled also
-    ''' records the last state applied, so buttons are only rewritten when that state changes.
+    ''' Runs on every tmrCheck tick rather than on selection events. buttonCopy.Enabled (on for any
+    ''' selection) and buttonStartApp.Enabled (on for one) also record the last state applied, so
+    ''' buttons are only rewritten when that state changes.
     ''' </summary>
     Private Sub UpdateButtonStates(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrCheck.Tick
         Try
             'enable/disable certain buttons depending on select/no select
             If ListItems.SelectedItems.Count <= 0 Then
-                ' Clears only when the buttons are still on. Add, Refresh and Exit are left as
-                ' they are.
-                If buttonStartApp.Enabled = True Then
+                ' Clears only when the buttons are still on, also after a multi-selection that
+                ' already turned Start off. Add, Refresh and Exit are left as they are.
+                If buttonCopy.Enabled = True Then
                     buttonDelete.Enabled = False
                     buttonEdit.Enabled = False
                     buttonStartApp.Enabled = False

@@ -119,12 +119,12 @@ Partial Friend Class StartupForm
                 Case "CodeInjection"
                     _configPath = "CodeInjection"
 
-                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER, "System\CurrentControlSet\Control\Session Manager\KnownDlls")
+                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, "System\CurrentControlSet\Control\Session Manager\KnownDlls")
 
-                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER, "System\CurrentControlSet\Control\Session Manager\SetupExecute")
-                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER, "System\CurrentControlSet\Control\Session Manager\KnownDlls")
+                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, "System\CurrentControlSet\Control\Session Manager\SetupExecute")
+                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, "System\CurrentControlSet\Control\Session Manager\KnownDlls")
 
-                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER, "System\CurrentControlSet\Control\Session Manager\BootExecute")
+                    If Not Privavio64bit.x64BitMode Then AddRegistryValues(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, "System\CurrentControlSet\Control\Session Manager\BootExecute")
 
                     LoadRegistryStartupItems("c:\windows\wininit.ini")
 
@@ -263,6 +263,8 @@ Partial Friend Class StartupForm
             ' Errors are logged and not rethrown. The finishing steps below still run on whatever
             ' was loaded before the error.
             PrivavioLog.Handle(ex)
+            ' An error in the second pass ends it here, so the flag is restored here too.
+            If Use64BitRegistry = True Then Privavio64bit.x64BitMode = False
         Finally
         End Try
 
@@ -288,8 +290,9 @@ Partial Friend Class StartupForm
     End Sub
 
     ''' <summary>
-    ''' Copies one column of every selected row. Column 0 or below uses the item text. A higher
-    ''' column reads that subitem, and an index past the row's subitems throws and is only logged.
+    ''' Copies one column of every selected row, one line per row. Column 0 or below uses the item
+    ''' text. A higher column reads that subitem, and an index past the row's subitems throws and
+    ''' is only logged.
     ''' </summary>
     Private Sub CopySelectedItems(ByVal column As Integer)
         Dim text As String
@@ -300,7 +303,7 @@ Partial Friend Class StartupForm
             For Each item As ListViewItem In ListItems.Items
                 If item.Selected Then
                     If text <> "" Then
-                        text &= ""
+                        text &= ControlChars.NewLine
                     End If
 
                     If column > 0 Then
@@ -337,11 +340,9 @@ Partial Friend Class StartupForm
 
             Application.DoEvents()
 
-            ' IsIdle goes back to True only when the dialog reports a save. Closing without saving
-            ' leaves it False.
-            If AddForm.Saved = True Then
-                IsIdle = True
-            End If
+            ' IsIdle goes back to True when the dialog closes, saved or not.
+            IsIdle = True
+            AddForm.Dispose()
 
 
         Catch ex As Exception

@@ -64,6 +64,11 @@ Partial Friend Class StartupForm
                             Privavio64bit.Disable64Redirection(has64BitOS)
                         End If
                     Catch ex As Exception
+                        ' A failed launch is logged, and the cursor and redirection are restored.
+                        Cursor.Current = Cursors.Default
+                        has64BitOS = False
+                        Privavio64bit.Disable64Redirection(has64BitOS)
+                        PrivavioLog.Handle(ex)
                     End Try
 
                 Case buttonAdd.Name, buttonConAdd.Name
@@ -144,7 +149,7 @@ Partial Friend Class StartupForm
 
 
             ' The 64-bit mode follows the group of the first selected row, and it is switched back
-            ' off after the refresh.
+            ' off after the refresh, or after an error.
             If Me.Use64BitRegistry = True Then
                 If (Me.ListItems.SelectedItems(0).Group.Name = Group64Primary.Name) Or
                    (Me.ListItems.SelectedItems(0).Group.Name = Group64Secondary.Name) Then
@@ -168,14 +173,14 @@ Partial Friend Class StartupForm
                 CurApp = curVal.Substring(curVal.IndexOf("_") + 1)
                 CurApp = CurApp.Substring(0, CurApp.IndexOf(":"))
                 frmProp.ItemName = CurApp
-                Dim hklm As PrivavioRegistry.ERegistryClassConstants
+                Dim hklm As PrivavioRegistry.ERegistryClassConstants = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
 
-                ' Contains is case-sensitive, so the two spellings pick different hives. A Name
-                ' with neither spelling leaves hklm at its default enum value.
+                ' An HKLM Run entry lives under HKEY_LOCAL_MACHINE with either spelling of the
+                ' 32-bit node, or with none.
                 If curVal.Contains("WOW6432Node") Then
                     hklm = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
                 ElseIf curVal.Contains("Wow6432Node") Then
-                    hklm = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
+                    hklm = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
                 End If
                 frmProp.RegistryHive = hklm
 
@@ -208,6 +213,7 @@ Partial Friend Class StartupForm
                     Next
                 End If
 
+                frmProp.Dispose()
                 frmProp = Nothing
             Else
 
@@ -266,6 +272,7 @@ Partial Friend Class StartupForm
                 End If
 
 
+                frmProp.Dispose()
                 frmProp = Nothing
 
             End If
@@ -279,6 +286,8 @@ Partial Friend Class StartupForm
 
         Catch ex As Exception
             PrivavioLog.Handle(ex)
+            Me.IsIdle = True
+            If Me.Use64BitRegistry Then Privavio64bit.x64BitMode = False
 
         End Try
     End Sub
