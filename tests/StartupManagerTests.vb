@@ -370,7 +370,7 @@ Public Class StartupManagerTests
             AnswerMessageBox(DialogResult.No)
             Click(f.buttonConDelete)
             Assert.Equal(1, f.ListItems.Items.Count)
-            Assert.False(CBool(Field(f, "IsIdle")))
+            Assert.True(CBool(Field(f, "IsIdle")))
         Finally
             CloseForm()
         End Try
@@ -507,6 +507,26 @@ Public Class StartupManagerTests
             Assert.Contains("Starting", output)
             Assert.DoesNotContain("Finished", output)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub S2_WinlogonRowShowsCompanyAndPathUnderTheirHeaders()
+        Dim ini As String = Path.Combine(Path.GetTempPath(), "s2cols_" & Guid.NewGuid().ToString("N") & ".ini")
+        File.WriteAllText(ini, "[colCompany]" & vbCrLf & "Company=Company" & vbCrLf & "[colPath]" & vbCrLf & "Path=Path" & vbCrLf & "[Unknown]" & vbCrLf & "Unknown=Unknown" & vbCrLf)
+        PrivavioLang.lang.INIFile = ini
+        Registry.CurrentUser.CreateSubKey(Winlogon).SetValue("S2Cols", "/no/such/cols.exe")
+        Try
+            Dim f As StartupForm = OpenForm()
+            Dim row = f.ListItems.Items.Cast(Of ListViewItem).First(Function(r) r.SubItems(1).Text = "S2Cols")
+            Dim headers = f.ListItems.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text).ToList()
+            Assert.Equal("Unknown", row.SubItems(headers.IndexOf("Company")).Text)
+            Assert.Equal("/no/such/cols.exe", row.SubItems(headers.IndexOf("Path")).Text)
+        Finally
+            CloseForm()
+            PrivavioLang.lang.INIFile = ""
+            File.Delete(ini)
+            Registry.CurrentUser.OpenSubKey(Winlogon, True).DeleteValue("S2Cols")
+        End Try
     End Sub
 
 End Class

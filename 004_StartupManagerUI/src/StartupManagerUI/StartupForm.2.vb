@@ -16,8 +16,8 @@ Partial Friend Class StartupForm
             Call PopulateTree(treeSections)
             ListItems.Columns.Add("1", PrivavioLibrary.PrivavioLang.lang.GetValue("colDesc", "Description"), 300)
             ListItems.Columns.Add("2", PrivavioLibrary.PrivavioLang.lang.GetValue("colStatus", "Status"), 200)
-            ListItems.Columns.Add("3", PrivavioLibrary.PrivavioLang.lang.GetValue("colPath", "Path"), 200)
-            ListItems.Columns.Add("4", PrivavioLibrary.PrivavioLang.lang.GetValue("colCompany", "Company"), 200)
+            ListItems.Columns.Add("3", PrivavioLibrary.PrivavioLang.lang.GetValue("colCompany", "Company"), 200)
+            ListItems.Columns.Add("4", PrivavioLibrary.PrivavioLang.lang.GetValue("colPath", "Path"), 200)
             Call ApplyLocalizedText()
             Call PrivavioLibrary.PrivavioFormStyles.LoadColumnSizes(Me)
             ListItems.SmallImageList = imgStSmall
@@ -98,9 +98,9 @@ Partial Friend Class StartupForm
             smallIcon = 0
             imageKey = ""
             ' Asks for one icon, the first, in both sizes; a handle still at 0 means the file gave
-            ' none.
+            ' none, and the icon is used only when both sizes came back.
             PrivavioLibrary.PrivavioFiles.ExtractIconEx(filePath, 0, largeIcon, smallIcon, 1)
-            If largeIcon > 0 Or smallIcon > 0 Then
+            If largeIcon > 0 And smallIcon > 0 Then
                 _iconCount = _iconCount + 1
                 AddItemIcon(ListItems, valueName, System.Drawing.Icon.FromHandle(CType(largeIcon, IntPtr)), System.Drawing.Icon.FromHandle(CType(smallIcon, IntPtr)))
                 ' The icon is stored under the value name, so the same string is the item's image
@@ -137,10 +137,10 @@ Partial Friend Class StartupForm
                 item.Group = _groupDisabled
             End If
             _itemCount += 1
-            Privavio64bit.Disable64Redirection(False)
         Catch ex As Exception
             Call PrivavioLibrary.PrivavioLog.Handle(ex)
         Finally
+            Privavio64bit.Disable64Redirection(False)
         End Try
     End Sub
 
@@ -192,7 +192,7 @@ Partial Friend Class StartupForm
             ' fileName is ByRef, so the caller's variable also holds this shortened name from here
             ' on.
             fileName = FileManager.GetFileName(fileName, False)
-            If largeIcon > 0 Or smallIcon > 0 Then
+            If largeIcon > 0 And smallIcon > 0 Then
                 _iconCount = _iconCount + 1
                 AddItemIcon(ListItems, fileName, System.Drawing.Icon.FromHandle(CType(largeIcon, IntPtr)), System.Drawing.Icon.FromHandle(CType(smallIcon, IntPtr)))
                 imageKey = fileName
@@ -232,7 +232,7 @@ Partial Friend Class StartupForm
             item.SubItems.Add(filePath)
             item.Font = _baseFont
             item.Checked = True
-            If itemPrefix = "pass" Then
+            If itemPrefix = "starts" Then
                 item.Group = _commonGroup
             Else
                 item.Group = _groupDisabled
@@ -285,6 +285,8 @@ Partial Friend Class StartupForm
     ''' then removes the shortcut.
     ''' </summary>
     Private Sub RegisterFileEntry(ByRef shortcutPath As String, ByRef section As String, ByRef targetPath As String)
+        Dim was32BitMode As Boolean
+        was32BitMode = Not PrivavioLibrary.Privavio64bit.x64BitMode
         Try
             Dim entryName As String
             Dim rootKey As PrivavioLibrary.PrivavioRegistry.ERegistryClassConstants
@@ -295,23 +297,22 @@ Partial Friend Class StartupForm
             End If
             entryName = shortcutPath
             entryName = FileManager.GetFileName(entryName, False)
-            Dim was32BitMode As Boolean
-            ' The 64-bit mode is switched off only if it was on, and switched back on only in that
-            ' case, so a caller already in 32-bit mode stays there.
-            was32BitMode = Not PrivavioLibrary.Privavio64bit.x64BitMode
+            ' The 64-bit mode is switched off only if it was on, and switched back on (in the
+            ' Finally, so also after an error) only in that case, so a caller already in 32-bit
+            ' mode stays there.
             If Use64BitRegistry AndAlso PrivavioLibrary.Privavio64bit.x64BitMode Then
                 PrivavioLibrary.Privavio64bit.x64BitMode = False
             End If
             Registry.SetRegValue(rootKey, "Software\Microsoft\Windows NT\CurrentVersion\Winlogon", entryName, targetPath, PrivavioLibrary.PrivavioRegistry.ERegistryValueTypes.String)
-            If Use64BitRegistry AndAlso Not was32BitMode Then
-                PrivavioLibrary.Privavio64bit.x64BitMode = True
-            End If
             ' The shortcut is removed only after the registry write; if the write throws, the
             ' shortcut is kept.
             FileManager.RemoveFile(shortcutPath, False)
         Catch ex As Exception
             Call PrivavioLibrary.PrivavioLog.Handle(ex)
         Finally
+            If Use64BitRegistry AndAlso Not was32BitMode Then
+                PrivavioLibrary.Privavio64bit.x64BitMode = True
+            End If
         End Try
     End Sub
 
@@ -321,6 +322,8 @@ Partial Friend Class StartupForm
     ''' under HKEY_CURRENT_USER.
     ''' </summary>
     Private Sub ConvertToShortcut(ByRef valueName As String, ByRef section As String, ByRef targetPath As String)
+        Dim was32BitMode As Boolean
+        was32BitMode = Not PrivavioLibrary.Privavio64bit.x64BitMode
         Try
             Dim entryName As String
             Dim rootKey As PrivavioLibrary.PrivavioRegistry.ERegistryClassConstants
@@ -334,21 +337,18 @@ Partial Friend Class StartupForm
             End If
             entryName = valueName
             entryName = FileManager.GetFileName(entryName, False)
-            Dim was32BitMode As Boolean
-            was32BitMode = Not PrivavioLibrary.Privavio64bit.x64BitMode
-            ' Same save-and-restore of the 64-bit mode as in RegisterFileEntry, limited to the
-            ' delete.
+            ' Same save-and-restore of the 64-bit mode as in RegisterFileEntry.
             If Use64BitRegistry AndAlso PrivavioLibrary.Privavio64bit.x64BitMode Then
                 PrivavioLibrary.Privavio64bit.x64BitMode = False
             End If
             Registry.DeleteValue(rootKey, "Software\Microsoft\Windows NT\CurrentVersion\Winlogon", entryName)
-            If Use64BitRegistry AndAlso Not was32BitMode Then
-                PrivavioLibrary.Privavio64bit.x64BitMode = True
-            End If
             FileManager.CreateShortcut(entryName, startupFolder, targetPath, "", targetPath)
         Catch ex As Exception
             Call PrivavioLibrary.PrivavioLog.Handle(ex)
         Finally
+            If Use64BitRegistry AndAlso Not was32BitMode Then
+                PrivavioLibrary.Privavio64bit.x64BitMode = True
+            End If
         End Try
     End Sub
 End Class

@@ -17,25 +17,21 @@ Partial Friend Class StartupForm
     ''' </summary>
     Private Sub MoveRegistryValue(ByRef RootKey As PrivavioRegistry.ERegistryClassConstants, ByRef RegName As String, ByRef HideGroup As String, ByRef FileName As String)
         If StringTable.ReturnValue(64) Then
+            Dim x64BitMode As Boolean
+            ' This holds whether the 64-bit mode was off on entry. The restores below then
+            ' switch it off only if this method was the one that switched it on.
+            x64BitMode = Not PrivavioLibrary.Privavio64bit.x64BitMode
             Try
                 Dim ComTemp As Object
                 If HideGroup.Contains(StringTable.GetValue(9628)) Then
-                    Dim x64BitMode As Boolean
-                    ' This holds whether the 64-bit mode was off on entry. The restore below then
-                    ' switches it off only if this method was the one that switched it on.
-                    x64BitMode = Not PrivavioLibrary.Privavio64bit.x64BitMode
                     If Use64BitRegistry = True AndAlso Not PrivavioLibrary.Privavio64bit.x64BitMode Then
                         PrivavioLibrary.Privavio64bit.x64BitMode = True
                     End If
-                    ' Read before delete: between the delete and the write below, the value exists
-                    ' only in ComTemp. If the write throws, the Catch logs it and the value is not
-                    ' put back.
+                    ' Read, write, then delete: if the write throws, the hidden entry is still
+                    ' in place.
                     ComTemp = Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, HideGroup & StringTable.GetValue(9670) & FileName, StringTable.GetValue(9676))
-                    ' This branch removes a whole key, not a single value as the Else branch does,
-                    ' so anything else stored under it goes too.
-                    Registry.DeleteKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, HideGroup & StringTable.GetValue(9694) & FileName)
                     If Use64BitRegistry = True Then
-                        ' Restored before SetRegValue, so the write at 55 goes through the view
+                        ' Restored before SetRegValue, so the write goes through the view
                         ' that was active on entry, not the forced 64-bit one.
                         If x64BitMode AndAlso PrivavioLibrary.Privavio64bit.x64BitMode Then
                             PrivavioLibrary.Privavio64bit.x64BitMode = False
@@ -43,14 +39,22 @@ Partial Friend Class StartupForm
                     End If
 
                     Registry.SetRegValue(RootKey, RegName, FileName, ComTemp, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+                    ' This branch removes a whole key, not a single value as the Else branch does,
+                    ' so anything else stored under it goes too. It goes through the forced 64-bit
+                    ' view it was read from.
+                    If Use64BitRegistry = True Then PrivavioLibrary.Privavio64bit.x64BitMode = True
+                    Registry.DeleteKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, HideGroup & StringTable.GetValue(9694) & FileName)
                 Else
                     ComTemp = Registry.GetRegValue(RootKey, HideGroup, FileName)
-                    Registry.DeleteValue(RootKey, HideGroup, FileName)
                     Registry.SetRegValue(RootKey, RegName, FileName, ComTemp, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+                    Registry.DeleteValue(RootKey, HideGroup, FileName)
                 End If
             Catch rbnew As Exception
                 PrivavioLibrary.PrivavioLog.Handle(rbnew)
             Finally
+                If Use64BitRegistry = True AndAlso x64BitMode Then
+                    PrivavioLibrary.Privavio64bit.x64BitMode = False
+                End If
             End Try
         End If
     End Sub
@@ -143,9 +147,9 @@ Partial Friend Class StartupForm
                                 ' are reset to 0 first, so a file with no icon leaves them at 0
                                 ' and takes the fallback image.
                                 PrivavioLibrary.PrivavioFiles.ExtractIconEx(FileRunBefore, 0, intIconLarge, intIconSmall, 1)
-                                ' If either handle is nonzero, the icon is registered under
+                                ' If both handles are nonzero, the icon is registered under
                                 ' ItemName, and ItemName becomes the image key.
-                                If intIconLarge > 0 Or intIconSmall > 0 Then
+                                If intIconLarge > 0 And intIconSmall > 0 Then
                                     _iconCount += 1
                                     myicon = ItemName
                                     ListItems.AddIcon(ItemName, System.Drawing.Icon.FromHandle(New System.IntPtr(intIconLarge)), System.Drawing.Icon.FromHandle(New System.IntPtr(intIconSmall)))
@@ -254,17 +258,15 @@ Partial Friend Class StartupForm
                             nodeID = CType(keyName, String)
                             Command = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(10182) & nodeID, StringTable.GetValue(10188)), String)
                             String2 = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(10206) & nodeID, StringTable.GetValue(10212)), String)
-                            ' This uses Contains, not equality as the shortcut loader does. An
-                            ' empty String2 therefore matches any txtRunFile, and a Nothing
-                            ' String2 throws ArgumentNullException. The Catch then logs it, and
-                            ' the remaining subkeys are skipped.
-                            If txtRunFile.Contains(String2) Then
+                            ' This uses Contains, not equality as the shortcut loader does. A
+                            ' subkey with no stored location (Nothing or empty) matches nothing.
+                            If String2 <> "" AndAlso txtRunFile.Contains(String2) Then
                                 FileRunBefore = FileManager.GetPFile(Command, 0)
                                 ReadOnly1 = False
                                 intIconLarge = 0
                                 intIconSmall = 0
                                 PrivavioLibrary.PrivavioFiles.ExtractIconEx(FileRunBefore, 0, intIconLarge, intIconSmall, 1)
-                                If intIconLarge > 0 Or intIconSmall > 0 Then
+                                If intIconLarge > 0 And intIconSmall > 0 Then
                                     _iconCount = _iconCount + 1
                                     ListItems.AddIcon(nodeID, System.Drawing.Icon.FromHandle(New System.IntPtr(intIconLarge)), System.Drawing.Icon.FromHandle(New System.IntPtr(intIconSmall)))
                                     myicon = nodeID
@@ -373,7 +375,7 @@ Partial Friend Class StartupForm
                 PrivavioLibrary.PrivavioFiles.ExtractIconEx(FileRunBefore, 0, intIconLarge, intIconSmall, 1)
                 ' The icon is stored under the value name, and that name becomes the item's image
                 ' key. Otherwise a fallback key is used, and ReadOnly1 is set.
-                If intIconLarge > 0 Or intIconSmall > 0 Then
+                If intIconLarge > 0 And intIconSmall > 0 Then
                     _iconCount = _iconCount + 1
                     ListItems.AddIcon(Name, System.Drawing.Icon.FromHandle(New System.IntPtr(intIconLarge)), System.Drawing.Icon.FromHandle(New System.IntPtr(intIconSmall)))
                     FileName = Name

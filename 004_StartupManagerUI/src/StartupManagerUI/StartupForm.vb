@@ -89,7 +89,7 @@ Partial Friend Class StartupForm
                             If Use64BitRegistry Then
                                 If u Then
                                     If Privavio64bit.x64BitMode Then
-                                        Privavio64bit.x64BitMode = True
+                                        Privavio64bit.x64BitMode = False
                                     End If
                                 End If
                             End If
@@ -129,14 +129,15 @@ Partial Friend Class StartupForm
                 For Each r As String In h
                     Me.ListItems.Items.Remove(Me.ListItems.Items.Item(r))
                 Next
-                ' IsIdle returns to True only on this path. An exception goes to the Catch and
-                ' leaves it False.
                 Me.RefreshList()
-                Me.IsIdle = True
             End If
         Catch t As Exception
             PrivavioLog.Handle(t)
         Finally
+            ' However the pass ends (No at the prompt, done, or an error), the form is idle again
+            ' and the 64-bit view set for the last item is switched back off.
+            Me.IsIdle = True
+            If Use64BitRegistry Then Privavio64bit.x64BitMode = False
         End Try
     End Sub
 
