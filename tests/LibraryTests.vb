@@ -53,6 +53,7 @@ Public Class LibraryTests
         Assert.Equal("Privavio", ini.GetValue("Main", "Name"))
         Assert.Equal(42, ini.GetInteger("Main", "Count", 0))
         Assert.True(ini.GetBoolean("Main", "On", False))
+        Assert.Contains("On=1", File.ReadAllText(ini.FileName))             ' not -1, which Windows reads back as 0
         Assert.Equal("", ini.GetValue("Main", "Missing"))
         Assert.Contains("Name=Privavio", File.ReadAllText(ini.FileName))
     End Sub
@@ -126,7 +127,7 @@ Public Class LibraryTests
     Private Sub ResetExclusions()
         Reg.DeleteKeys(HKLM, smartyregistrysectionexceptions)
         Reg.DeleteKeys(HKLM, smartyregistrysectionfileexceptions)
-        ClearSettings(PrivavioSettings.sUser.GlobalUser, AppString)
+        ClearSettings(PrivavioSettings.sUser.GlobalUser, AppString, FileAppString)
     End Sub
 
     <Fact>
@@ -136,15 +137,15 @@ Public Class LibraryTests
             PrivavioExclusions.InitExclusions()
             Assert.NotNull(PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, AppString))
             Assert.Contains("HKLM\system\setup", Reg.EnumRegValues(HKLM, smartyregistrysectionexceptions))
-            ' InitRegExceptions sets the shared AppString first, so InitFileExceptions already sees a
-            ' later run: no file defaults are written and the file list starts empty.
-            Assert.Null(Reg.EnumRegValues(HKLM, smartyregistrysectionfileexceptions))
-            Assert.Empty(listFileExceptions)
+            ' The file defaults are written and loaded on the first run too.
+            Assert.Contains("%windir%\fonts\", Reg.EnumRegValues(HKLM, smartyregistrysectionfileexceptions))
+            Assert.Contains("%windir%\fonts\", listFileExceptions)
             ' next run: read back from the registry
             Reg.DeleteValue(HKLM, smartyregistrysectionexceptions, "HKLM\software\classes")
             PrivavioExclusions.InitExclusions()
             Assert.Contains("HKLM\system\setup", listRegExceptions)
             Assert.DoesNotContain("HKLM\software\classes", listRegExceptions)
+            Assert.Contains("%windir%\fonts\", listFileExceptions)
 
             AddToRegistryExceptions("HKCU\Software\LibTest")
             AddToPathExceptions("/lib/test/path")
@@ -168,7 +169,8 @@ Public Class LibraryTests
             PrivavioExclusions.InitExclusions()
             AddToPathExceptions("/data/a/b")
             Assert.True(RegItemIsException("HKLM\System\SetupX"))           ' case-insensitive prefix
-            Assert.False(RegItemIsException("HKEY_USERS\S-1-5-21-123"))     ' "*" is a literal character
+            Assert.True(RegItemIsException("HKEY_USERS\S-1-5-21-123"))      ' "*" stands for any text
+            Assert.False(RegItemIsException("HKEY_USERS\S-1-5-22"))
             Assert.True(FileItemIsException("/DATA/a/b/x.txt"))             ' item below an entry
             Assert.True(FileItemIsException("/data/a"))                     ' parent of an entry
             Assert.False(FileItemIsException("/data/c"))
@@ -266,6 +268,30 @@ Public Class LibraryTests
         ' The server address is a hidden string, so the download fails and is logged.
         Assert.Equal("{23090}", PrivavioNet.updServer)
         Assert.True(File.Exists(Path.Combine(Tmp, "{22958}")))
+    End Sub
+
+    <Fact>
+    Public Sub Job6_DoINeedUpdate_ComparesVersionsPartByPart()
+        ' Server address, INI names and keys and the version separator are hidden strings: their placeholders stand in.
+        Dim appDir As String = Path.GetDirectoryName(GetType(PrivavioNet).Assembly.Location) ' the library's My.Application.Info.DirectoryPath
+        Dim ini As New PrivavioINI(appDir & "{23296}")
+        Try
+            Reg.SetRegValue(HKLM, "{23008}", "{23066}", New Uri(MakeFile("upd.bin", 10)).AbsoluteUri, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+            ' installed | offered | update?
+            For Each v In {"1{23718}2{23718}3{23718}4|1{23718}3|True", "1{23718}3|1{23718}2{23718}3{23718}4|False", "4{23718}0{23718}0{23718}40000|4{23718}0{23718}0{23718}40001|True"}
+                Dim p() As String = v.Split("|"c)
+                Reg.SetRegValue(HKLM, "{23440}", "{23498}", p(0), PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+                ini.WriteString("{23410}", "{23422}", p(1))
+                Assert.Equal(CBool(p(2)), PrivavioNet.DoINeedUpdate())
+            Next
+        Finally
+            Reg.DeleteKeys(HKLM, "{23008}")
+            Reg.DeleteKeys(HKLM, "{23440}")
+            File.Delete(ini.FileName)
+            File.Delete(appDir & "{23258}")
+            PrivavioNet.strVer = Nothing
+            PrivavioNet.strNowVer = Nothing
+        End Try
     End Sub
 
     ' ---- Job 7: PrivavioFile (003) ----

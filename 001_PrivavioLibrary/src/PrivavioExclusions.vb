@@ -20,8 +20,8 @@ Public Module PrivavioExclusions
 
     ''' <summary>
     ''' InitUserKeys must run before InitRegExceptions, because the first-run defaults add per-user
-    ''' entries built from listUserKeys. InitRegExceptions and InitFileExceptions both test and set
-    ''' the same AppString setting, so their order decides which one sees the first-run state.
+    ''' entries built from listUserKeys. InitRegExceptions tests and sets AppString, and
+    ''' InitFileExceptions FileAppString, so each sees its own first-run state.
     ''' </summary>
     Public Sub InitExclusions()
         InitUserKeys()
@@ -72,7 +72,7 @@ Public Module PrivavioExclusions
         listFileExceptions = New List(Of String)
 
         'Get file exceptions from registry
-        If PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, AppString) Is Nothing Then
+        If PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, FileAppString) Is Nothing Then
             'no file exceptions yet
             listFileExceptions.Add("%windir%\fonts\")
             listFileExceptions.Add("%windir%\java\")
@@ -147,7 +147,7 @@ Public Module PrivavioExclusions
             Next
 
             'Mark the key as initialized
-            PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, AppString, True, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+            PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, FileAppString, True, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
 
         Else
             'Get new file exceptions
@@ -359,9 +359,9 @@ Public Module PrivavioExclusions
             'Use "StartsWith" to check key exceptions
             For Each tmp In listRegExceptions
                 ' This is a case-insensitive prefix test. "HKLM\system\setup" also covers
-                ' "HKLM\System\SetupX". A "*" in an entry is an ordinary character here, so
-                ' "HKEY_USERS\S-1-5-21*" only matches items that contain that literal "*".
-                If Item.ToLower.StartsWith(tmp.ToLower) = True Then Return True
+                ' "HKLM\System\SetupX". A "*" in an entry stands for any text, so
+                ' "HKEY_USERS\S-1-5-21*" matches every "HKEY_USERS\S-1-5-21-..." key.
+                If System.Text.RegularExpressions.Regex.IsMatch(Item, "^" & System.Text.RegularExpressions.Regex.Escape(tmp).Replace("\*", ".*"), System.Text.RegularExpressions.RegexOptions.IgnoreCase) = True Then Return True
             Next
         End If
         Return False

@@ -399,7 +399,7 @@ Public Class PrivavioFiles
                 tmp = RTstr.IndexOf(PrivavioXor.GetString("QgwBBw0="), RTstr.IndexOf(PrivavioXor.GetString("Rg0KCA==")))
                 If tmp > 0 Then
                     sArgumens = RTstr.Substring(RTstr.IndexOf(PrivavioXor.GetString("AA0CAA==")) + 5)
-                    RTstr = RTstr.Substring(0, sPath.IndexOf(PrivavioXor.GetString("QkE=")) + 4)
+                    RTstr = RTstr.Substring(0, RTstr.IndexOf(PrivavioXor.GetString("QkE=")) + 4)
                 End If
 
 
@@ -407,7 +407,7 @@ Public Class PrivavioFiles
                 tmp = RTstr.IndexOf(PrivavioXor.GetString("AwAIQjc="), RTstr.IndexOf(PrivavioXor.GetString("RgQKRzM=")))
                 If tmp > 0 Then
                     sArgumens = RTstr.Substring(RTstr.IndexOf(PrivavioXor.GetString("QkE3")) + 8)
-                    RTstr = RTstr.Substring(0, sPath.IndexOf(PrivavioXor.GetString("BAM=Rwk=Rw==")) + 7)
+                    RTstr = RTstr.Substring(0, RTstr.IndexOf(PrivavioXor.GetString("BAM=Rwk=Rw==")) + 7)
                 End If
 
             End If
@@ -464,8 +464,8 @@ Public Class PrivavioFiles
 
         ' The guard keeps the Substring below from failing on an empty ProgramFiles value.
         If spec.ProgramFiles IsNot Nothing AndAlso spec.ProgramFiles <> "" Then
-            If FilePath.ToLower = spec.ProgramFiles Then FilePath = ""
-            If FilePath.ToLower = spec.ProgramFiles.Substring(0, spec.ProgramFiles.Length - 1) Then FilePath = ""
+            If FilePath.ToLower = spec.ProgramFiles.ToLower Then FilePath = ""
+            If FilePath.ToLower = spec.ProgramFiles.Substring(0, spec.ProgramFiles.Length - 1).ToLower Then FilePath = ""
         End If
 
         If FilePath.ToLower = spec.Documents.ToLower Then FilePath = ""
@@ -771,7 +771,7 @@ Public Class PrivavioFiles
                 Application.DoEvents()
                 ' An empty gAppName makes Substring throw, which ends the search with "". Or
                 ' evaluates both sides.
-                If gAppName.ToLower.Contains(Fs) Or gAppName.Substring(0, 1).ToLower = s.Substring(0, 1).ToLower Then
+                If gAppName.ToLower.Contains(Fs.ToLower) Or gAppName.Substring(0, 1).ToLower = s.Substring(0, 1).ToLower Then
                     If ExtractIcon(0, FF, 0) > 0 Then Return FF
                 End If
             Next
@@ -971,7 +971,7 @@ Public Class PrivavioFiles
         Dim WshShell As Object = CreateObject(PrivavioXor.GetString("PhECDBgBJVM3BAwNHg8EFA0cGQ=="))
         Dim linkName As String = SpecFolder & PrivavioXor.GetString("Vw==") & Name
         Dim Lnk As Object = WshShell.CreateShortcut(linkName)
-        Lnk.WorkingDirectory = CommandLine
+        Lnk.Arguments = CommandLine
         Lnk.TargetPath = PathToEXE
         Lnk.IconLocation = iconfile
         Lnk.Save()

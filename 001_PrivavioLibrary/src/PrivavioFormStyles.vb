@@ -139,9 +139,9 @@ Public Module PrivavioFormStyles
                 SetPrivavioSetting(PrivavioSettings.sUser.Current, frm.Name & "_FormState", "Normal", PrivavioRegistry.ERegistryValueTypes.REG_SZ)
             End If
 
-            ' A maximized form saves no size, so the last normal size stays stored. LoadFormState
-            ' applies that size before maximizing.
-            If Not bMaximized Then
+            ' A maximized or minimized form saves no size, so the last normal size stays stored.
+            ' LoadFormState applies that size before maximizing.
+            If Not bMaximized AndAlso frm.WindowState <> FormWindowState.Minimized Then
                 If frm.Width > 100 Then
                     SetPrivavioSetting(PrivavioSettings.sUser.Current, frm.Name & "_FormWidth", frm.Width.ToString, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
                 End If

@@ -80,7 +80,7 @@ Public Class PrivavioINI
     Public Sub [WriteBoolean](ByVal Section As String, ByVal Key As String, ByVal Value As Boolean)
         'Write Boolean
         'bool to int
-        WriteString(Section, Key, CStr(CInt(Value)))
+        WriteString(Section, Key, CStr(If(Value, 1, 0)))
 
         'flush INI file
         FlushWriting()
@@ -219,7 +219,7 @@ Public Class PrivavioNet
             Cursor.Current = Cursors.WaitCursor
 
             nError = 0
-            lResult = ShellExecute(nError, Licensing.LicenseManager.DecryptString(22996), sLinkTo, "", SW_NORMAL, SW_NORMAL)
+            lResult = ShellExecute(nError, Licensing.LicenseManager.DecryptString(22996), sLinkTo, "", "", SW_NORMAL)
 
             If lResult >= 0 And lResult <= 0 Then
 
@@ -284,7 +284,9 @@ Public Class PrivavioNet
             Dim strArr() As String = Split(strVersion, Licensing.LicenseManager.DecryptString(23718))
             Dim strG As String = ""
             For i As Short = 0 To UBound(strArr)
-                strG += strArr(i)
+                ' Each part takes five digits (a version part is at most 65535), so two joined
+                ' versions compare part by part as text.
+                strG += strArr(i).Trim.PadLeft(5, "0"c)
             Next
             Return strG
         Catch ex As Exception
@@ -295,13 +297,14 @@ Public Class PrivavioNet
 
     Public Shared Function DoINeedUpdate() As Boolean
         Try
-100:        Dim CurVer As Short = 0
-            Dim UpdVer As Short = 0
+100:        Dim CurVer As String = ""
+            Dim UpdVer As String = ""
             If IsUpdate() Then
 102:            If strNowVer = "" Or strVer = "" Then Return False
-104:            CurVer = CShort(VersRemovePoint(strNowVer))
-106:            UpdVer = CShort(VersRemovePoint(strVer))
-108:            If UpdVer > CurVer Then
+104:            CurVer = VersRemovePoint(strNowVer)
+106:            UpdVer = VersRemovePoint(strVer).PadRight(CurVer.Length, "0"c)
+                CurVer = CurVer.PadRight(UpdVer.Length, "0"c)
+108:            If String.CompareOrdinal(UpdVer, CurVer) > 0 Then
                     'UPDATE IMA VISE VERZIJE NEGO STO JE CISTA INSTALACIJA
 110:                Return True
                 End If

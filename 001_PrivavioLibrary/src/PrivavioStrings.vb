@@ -1,5 +1,5 @@
 ''' <summary>
-''' Registry sections and the setting name the exclusion lists are kept under.
+''' Registry sections and the setting names the exclusion lists are kept under.
 ''' </summary>
 Public Module PrivavioStrings
 
@@ -14,9 +14,14 @@ Public Module PrivavioStrings
     Public Const smartyregistrysectionfileexceptions As String = "Software\Privavio\FileExceptions"
 
     ''' <summary>
-    ''' Global setting that marks the default exceptions as written.
+    ''' Global setting that marks the default registry exceptions as written.
     ''' </summary>
     Public Const AppString As String = "ExceptionsInitialized"
+
+    ''' <summary>
+    ''' Global setting that marks the default file exceptions as written.
+    ''' </summary>
+    Public Const FileAppString As String = "FileExceptionsInitialized"
 
 End Module
 
