@@ -229,7 +229,7 @@ unsigned GetPrivateProfileIntA(const char *app, const char *key, int def, const 
     if (*p == '-' || *p == '+') neg = (*p++ == '-');
     if (p[0] == '0' && (p[1] == 'x' || p[1] == 'X')) { base = 16; p += 2; }
     unsigned long v = strtoul(p, NULL, base);
-    return (unsigned)(neg ? -v : v);
+    return neg ? 0 : (unsigned)v; /* as Windows: a value below zero reads as 0 */
 }
 
 int WritePrivateProfileStringA(const char *app, const char *key, const char *value, const char *file)
