@@ -163,7 +163,7 @@ Public Class ProcessExplorerTests
             SelectOnly(f, KeyOf(child))
             Dim message As String = ActivateAndReadMessage(f)
             Assert.Contains("""sleep"" (PID " & child.Id & ")", message)
-            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(x) TypeOf x Is cQ7D2WE6gtnqWWG1ew.h.b.ProcessDetailsForm)
+            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(x) TypeOf x Is ProcessDetailsForm)
             child.Kill()
         End Using
     End Sub

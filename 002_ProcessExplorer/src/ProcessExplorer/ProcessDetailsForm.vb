@@ -1,4 +1,4 @@
-Namespace cQ7D2WE6gtnqWWG1ew.h.b
+Namespace ProcessExplorer
 ''' <summary>
 ''' The Advanced Information window: one process's name, id, parent id, path, memory, start time
 ''' and CPU, each on its own row.

@@ -1,5 +1,3 @@
-Imports cQ7D2WE6gtnqWWG1ew.h
-
 Namespace ProcessExplorer
 Partial Friend Class ProcessExplorerForm
     Inherits DevComponents.DotNetBar.Office2007Form
@@ -94,7 +92,7 @@ Partial Friend Class ProcessExplorerForm
                 ' Subitem 1 holds the PID. A separate message is shown for each selected process
                 ' that has no UI.
                 If Me.IsUIProcess(Integer.Parse(item.SubItems(1).Text)) Then
-                    Dim _tpAdv As New b.ProcessDetailsForm(CType(item.Tag, ProcessInfo))
+                    Dim _tpAdv As New ProcessDetailsForm(CType(item.Tag, ProcessInfo))
                     _tpAdv.StartPosition = FormStartPosition.CenterParent
                     _tpAdv.Show(Me)
                 Else
