@@ -13,7 +13,7 @@ Imports Xunit
 Public Class UpdaterTests
 
     Private Shared ReadOnly NL As String = Environment.NewLine
-    Private Shared ReadOnly AppDir As String = UpdateContext.UpdatePackage.Info.DirectoryPath
+    Private Shared ReadOnly AppDir As String = IO.Path.GetDirectoryName(GetType(frmUpdate).Assembly.Location)
 
     Private Shared Function Member(ByVal f As frmUpdate, ByVal name As String) As Object
         Return GetType(frmUpdate).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)

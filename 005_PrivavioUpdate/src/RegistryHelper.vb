@@ -8,7 +8,7 @@ Public Class RegistryHelper
     ''' <summary>Starts the program named by StrFilename in the application folder and waits for it to end; True when it ran.</summary>
     Public Shared Function RunAndWait(ByVal State As RegistryState) As Boolean
         Try
-            Using proc As Process = Process.Start(UpdateContext.UpdatePackage.Info.DirectoryPath & State.StrFilename)
+            Using proc As Process = Process.Start(My.Application.Info.DirectoryPath & State.StrFilename)
                 proc.WaitForExit()
             End Using
             Return True

@@ -16,9 +16,9 @@ Public Class frmUpdate
                 buttonUpdate.Enabled = False
                 lblUpdate.Text = PrivavioLibrary.PrivavioLang.lang.GetValue("frmUpdate", "Loading")
                 If updType = "zip" Then
-                    Downloader.DownloadFileWithProgress(strPath, UpdateContext.UpdatePackage.Info.DirectoryPath & "\definitions.zip")
+                    Downloader.DownloadFileWithProgress(strPath, My.Application.Info.DirectoryPath & "\definitions.zip")
                 Else
-                    Downloader.DownloadFileWithProgress(strPath, UpdateContext.UpdatePackage.Info.DirectoryPath & "\Update.exe" & updType)
+                    Downloader.DownloadFileWithProgress(strPath, My.Application.Info.DirectoryPath & "\Update.exe" & updType)
                 End If
             Else
                 txtInf.AppendText(Environment.NewLine & PrivavioLibrary.PrivavioLang.lang.GetValue("frmUpdate", "errConn"))
@@ -47,7 +47,7 @@ Public Class frmUpdate
                 txtInf.AppendText(Environment.NewLine & Environment.NewLine & PrivavioLibrary.PrivavioLang.lang.GetValue("frmUpdate", "login5"))
                 Dim Retour As Boolean = False
                 Try
-                    floPrivavioZip.ExtractZip(UpdateContext.UpdatePackage.Info.DirectoryPath & "\definitions.zip", UpdateContext.UpdatePackage.Info.DirectoryPath, "")
+                    floPrivavioZip.ExtractZip(My.Application.Info.DirectoryPath & "\definitions.zip", My.Application.Info.DirectoryPath, "")
                     Retour = True
                 Catch ex As Exception
                 End Try
@@ -56,7 +56,7 @@ Public Class frmUpdate
                     tmr.Enabled = False
                     pic1.Visible = True
 
-                    Kill(UpdateContext.UpdatePackage.Info.DirectoryPath & "\definitions.zip")
+                    Kill(My.Application.Info.DirectoryPath & "\definitions.zip")
                     updateSuccess = True
                 Else
                     txtInf.AppendText(Environment.NewLine & Environment.NewLine & PrivavioLibrary.PrivavioLang.lang.GetValue("frmUpdate", "epz"))
@@ -71,11 +71,11 @@ Public Class frmUpdate
                 PrivavioLibrary.PrivavioSettings.SetPrivavioSetting(PrivavioLibrary.PrivavioSettings.sUser.CurrentUser, "Last_UPD", DateString, PrivavioLibrary.PrivavioRegistry.ERegistryValueTypes.REG_SZ)
                 txtInf.AppendText(Environment.NewLine & Environment.NewLine & PrivavioLibrary.PrivavioLang.lang.GetValue("frmUpdate", "createAut"))
                 If PrivavioLibrary.PrivavioNet.IsUpdUpgr = True Then
-                    Process.Start(UpdateContext.UpdatePackage.Info.DirectoryPath & "\update.exe" & updType)
+                    Process.Start(My.Application.Info.DirectoryPath & "\update.exe" & updType)
                     Me.Close()
                     Exit Sub
                 ElseIf PrivavioLibrary.PrivavioNet.AUUpdate = True Then
-                    Process.Start(UpdateContext.UpdatePackage.Info.DirectoryPath & "\Update.exe" & updType, "1")
+                    Process.Start(My.Application.Info.DirectoryPath & "\Update.exe" & updType, "1")
                     PrivavioLibrary.PrivavioSettings.SetPrivavioSetting(PrivavioLibrary.PrivavioSettings.sUser.CurrentUser, "UPD_Version", PrivavioLibrary.PrivavioNet.strVer, PrivavioLibrary.PrivavioRegistry.ERegistryValueTypes.REG_SZ)
                     Me.Close()
                     Exit Sub
