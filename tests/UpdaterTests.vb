@@ -226,8 +226,8 @@ Public Class UpdaterTests
                 Assert.True(CBool(Member(f, "updateSuccess")))
                 Assert.False(f.buttonUpdate.Enabled)
             End Using
-            Dim missing As New RegistryHelper.RegistryState With {.StrFilename = "\no-such-update.exe"}
-            Assert.False(RegistryHelper.RunAndWait(missing))
+            Dim missing As New UpdateRunner.UpdateProgram With {.StrFilename = "\no-such-update.exe"}
+            Assert.False(UpdateRunner.RunAndWait(missing))
             Using f As New frmUpdate
                 SetMember(f, "updType", "-no-such")
                 f.buttonUpdate.Enabled = False

@@ -5,7 +5,7 @@ Public Class frmUpdate
     Dim iNeedUpod As Boolean
     Dim strPath As String, updType As String
     Dim updateSuccess As Boolean
-    Dim b_lExternalUpd As RegistryHelper.RegistryState
+    Dim externalUpdate As UpdateRunner.UpdateProgram
     Dim pathSF As New PrivavioLibrary.SpecialFolders
 
     Private Function Con() As Boolean
@@ -81,8 +81,8 @@ Public Class frmUpdate
                     Exit Sub
                 Else
                     Me.Visible = False
-                    Me.b_lExternalUpd.StrFilename = "\Update.exe" & updType
-                    If RegistryHelper.RunAndWait(Me.b_lExternalUpd) Then
+                    Me.externalUpdate.StrFilename = "\Update.exe" & updType
+                    If UpdateRunner.RunAndWait(Me.externalUpdate) Then
                         Me.Visible = True
                         Select Case PrivavioLibrary.PrivavioSettings.GetPrivavioSetting(PrivavioLibrary.PrivavioSettings.sUser.CurrentUser, "UPD_Version")
                             Case PrivavioLibrary.PrivavioNet.strVer

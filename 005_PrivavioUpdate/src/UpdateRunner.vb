@@ -1,12 +1,12 @@
 ''' <summary>Hands over to the downloaded update program.</summary>
-Public Class RegistryHelper
+Public Class UpdateRunner
 
-    Public Structure RegistryState
+    Public Structure UpdateProgram
         Public StrFilename As String
     End Structure
 
     ''' <summary>Starts the program named by StrFilename in the application folder and waits for it to end; True when it ran.</summary>
-    Public Shared Function RunAndWait(ByVal State As RegistryState) As Boolean
+    Public Shared Function RunAndWait(ByVal State As UpdateProgram) As Boolean
         Try
             Using proc As Process = Process.Start(My.Application.Info.DirectoryPath & State.StrFilename)
                 proc.WaitForExit()
