@@ -11,7 +11,7 @@ Namespace ProcessExplorer
 Partial Friend Class ProcessExplorerForm
     Inherits DevComponents.DotNetBar.Office2007Form
 
-    Private fileUtils As PrivavioLibrary.PrivavioFiles
+    Private fileUtils As New PrivavioLibrary.PrivavioFiles
 
     Private WithEvents tmrProc As System.Windows.Forms.Timer
 

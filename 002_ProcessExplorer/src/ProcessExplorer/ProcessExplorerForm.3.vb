@@ -1,7 +1,6 @@
 Namespace ProcessExplorer
 Partial Friend Class ProcessExplorerForm
     Inherits DevComponents.DotNetBar.Office2007Form
-    Private _fileUtils As PrivavioLibrary.PrivavioFiles
 
     Private Sub OnMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonRefresh.Click, buttonTerminate.Click, buttonAdvanced.Click, buttonSearchOnline.Click, buttonSelectAll.Click, buttonCopy.Click, buttonCopyAll.Click, buttonExit.Click, buttonConCopyAll.Click, buttonConCopyDescription.Click, buttonConCopyName.Click, buttonConCopyPublisher.Click, buttonConCopyTarget.Click
         Try
@@ -282,7 +281,7 @@ Partial Friend Class ProcessExplorerForm
             itemAdd.SubItems.Add(itemName)
             itemAdd.SubItems.Add(_description)
             itemAdd.SubItems.Add(strFilePath)
-            itemAdd.SubItems.Add(_fileUtils.FormatByteSize(CDbl(fileSize)))
+            itemAdd.SubItems.Add(fileUtils.FormatByteSize(CDbl(fileSize)))
 
             ' A start time in the year 1901 or earlier (none read) is shown as unknown.
             If _CreationTime.Year > 1901 Then

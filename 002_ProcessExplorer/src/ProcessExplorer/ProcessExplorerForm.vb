@@ -102,15 +102,12 @@ Partial Friend Class ProcessExplorerForm
     Dim _itemKeys As Collections.Generic.List(Of String) = New Collections.Generic.List(Of String)
     Dim _registry As PrivavioLibrary.PrivavioRegistry = New PrivavioLibrary.PrivavioRegistry
 
-    Dim FileScan As PrivavioLibrary.PrivavioFiles = New PrivavioLibrary.PrivavioFiles
-
     ''' <summary>
     ''' InitializeComponent creates and lays out the controls declared here, so any code that
     ''' touches them must run after this call.
     ''' </summary>
     Public Sub New()
         InitializeComponent()
-        fileUtils = FileScan : _fileUtils = FileScan
     End Sub
 
     'Form overrides dispose to clean up the component list.
