@@ -57,7 +57,7 @@ Partial Friend Class ProcessExplorerForm
                     Case "buttonRefresh"
                         Me.picLoading.Visible = True
                         Me.SetButtonsEnabled(False)
-                        Me.InitList(Me.listProcess)
+                        Me.FillProcessList(Me.listProcess)
 
                         Me.picLoading.Visible = False
                         Me.SetButtonsEnabled(True)
@@ -223,7 +223,7 @@ Partial Friend Class ProcessExplorerForm
             If hIconSmall > 0 Then
                 itemIcon = CShort((imgStBig.Images.Count + 1))
 
-                AddImageToList(Me.listProcess, itemIcon.ToString(), Icon.FromHandle(New IntPtr(hIconLarge)), Icon.FromHandle(New IntPtr(hIconSmall)))
+                Me.listProcess.AddIcon(itemIcon.ToString(), Icon.FromHandle(New IntPtr(hIconLarge)), Icon.FromHandle(New IntPtr(hIconSmall)))
             Else
                 itemIcon = 0
             End If

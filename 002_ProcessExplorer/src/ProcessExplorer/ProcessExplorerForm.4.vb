@@ -24,13 +24,6 @@ Partial Friend Class ProcessExplorerForm
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The Refresh button's name for FillProcessList.
-    ''' </summary>
-    Private Sub InitList(ByVal lv As PrivavioProcessViewer.NewListView)
-        FillProcessList(lv)
-    End Sub
-
     Private Function ProcessExists(ByVal pid As String) As Boolean
         Try
             Process.GetProcessById(Integer.Parse(pid))
@@ -56,13 +49,6 @@ Partial Friend Class ProcessExplorerForm
     ''' </summary>
     Private Sub CloseViewer()
         tmrClose.Enabled = True
-    End Sub
-
-    ''' <summary>
-    ''' The list's own AddIcon does this.
-    ''' </summary>
-    Private Sub AddImageToList(ByVal lv As PrivavioProcessViewer.NewListView, ByVal imageKey As String, ByVal largeIcon As Icon, ByVal smallIcon As Icon)
-        lv.AddIcon(imageKey, largeIcon, smallIcon)
     End Sub
 End Class
 End Namespace

@@ -102,7 +102,7 @@ Partial Friend Class StartupForm
             PrivavioLibrary.PrivavioFiles.ExtractIconEx(filePath, 0, largeIcon, smallIcon, 1)
             If largeIcon > 0 And smallIcon > 0 Then
                 _iconCount = _iconCount + 1
-                AddItemIcon(ListItems, valueName, System.Drawing.Icon.FromHandle(CType(largeIcon, IntPtr)), System.Drawing.Icon.FromHandle(CType(smallIcon, IntPtr)))
+                ListItems.AddIcon(valueName, System.Drawing.Icon.FromHandle(CType(largeIcon, IntPtr)), System.Drawing.Icon.FromHandle(CType(smallIcon, IntPtr)))
                 ' The icon is stored under the value name, so the same string is the item's image
                 ' key; without an icon the key is "null".
                 imageKey = valueName
@@ -194,7 +194,7 @@ Partial Friend Class StartupForm
             fileName = FileManager.GetFileName(fileName, False)
             If largeIcon > 0 And smallIcon > 0 Then
                 _iconCount = _iconCount + 1
-                AddItemIcon(ListItems, fileName, System.Drawing.Icon.FromHandle(CType(largeIcon, IntPtr)), System.Drawing.Icon.FromHandle(CType(smallIcon, IntPtr)))
+                ListItems.AddIcon(fileName, System.Drawing.Icon.FromHandle(CType(largeIcon, IntPtr)), System.Drawing.Icon.FromHandle(CType(smallIcon, IntPtr)))
                 imageKey = fileName
             Else
                 imageKey = "null"

@@ -269,7 +269,7 @@ Partial Friend Class StartupForm
         End Try
 
         ' Reached once per click, after all passes.
-        FinishListLoad()
+        RefreshStatus()
 
         IsIdle = True
 

@@ -277,7 +277,7 @@ Partial Friend Class StartupForm
 
             End If
 
-            RefreshListView()
+            RefreshStatus()
             Me.IsIdle = True
 
             If Me.Use64BitRegistry Then

@@ -10,39 +10,11 @@ Partial Friend Class StartupForm
     Private Const RegKeyX86 As String = "Software\Wow6432Node\Microsoft\Windows\CurrentVersion\"
 
     ''' <summary>
-    ''' Adds an entry's large and small icon to the list's image lists under key.
-    ''' </summary>
-    Private Sub AddItemIcon(ByVal lv As PrivavioStartupManager.NewListView, ByVal key As String, ByVal largeIcon As Icon, ByVal smallIcon As Icon)
-        lv.AddIcon(key, largeIcon, smallIcon)
-    End Sub
-
-    ''' <summary>
     ''' Shows in the status bar how many entries the list holds, with the same text as the count
     ''' under the list.
     ''' </summary>
     Private Sub RefreshStatus()
         labelStatus.Text = ListItems.Items.Count & " " & PrivavioLang.lang.GetValue("Startup", "ItemsFound")
-    End Sub
-
-    ''' <summary>
-    ''' After rows were deleted.
-    ''' </summary>
-    Private Sub RefreshList()
-        RefreshStatus()
-    End Sub
-
-    ''' <summary>
-    ''' After an edit, which removes the old row and adds the new one.
-    ''' </summary>
-    Private Sub RefreshListView()
-        RefreshStatus()
-    End Sub
-
-    ''' <summary>
-    ''' At the end of a section load.
-    ''' </summary>
-    Private Sub FinishListLoad()
-        RefreshStatus()
     End Sub
 
     ''' <summary>

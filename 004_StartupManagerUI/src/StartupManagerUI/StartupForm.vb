@@ -129,7 +129,7 @@ Partial Friend Class StartupForm
                 For Each r As String In h
                     Me.ListItems.Items.Remove(Me.ListItems.Items.Item(r))
                 Next
-                Me.RefreshList()
+                Me.RefreshStatus()
             End If
         Catch t As Exception
             PrivavioLog.Handle(t)
