@@ -4,12 +4,6 @@ Imports System.Text
 Namespace PrivavioProcess
 
     ''' <summary>
-    ''' Named by the process explorer's Imports only; no member of it is used.
-    ''' </summary>
-    Public Class ProcessList
-    End Class
-
-    ''' <summary>
     ''' One running process, read through System.Diagnostics.Process. The parent id and the owner
     ''' have no .NET call, so they come from Win32; a process that cannot be opened gives 0 and "".
     ''' </summary>

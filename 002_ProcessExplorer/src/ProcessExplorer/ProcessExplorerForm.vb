@@ -4,7 +4,6 @@ Imports System.Security.Permissions
 Imports PrivavioLibrary
 Imports PrivavioLibrary.PrivavioProcess
 Imports System.Diagnostics.FileVersionInfo
-Imports PrivavioLibrary.PrivavioProcess.ProcessList
 Imports Microsoft.Win32
 
 Namespace ProcessExplorer
