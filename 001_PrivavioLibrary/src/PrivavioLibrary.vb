@@ -51,15 +51,11 @@ Public Class PrivavioINI
 
     End Function
     Public Function [GetInteger](ByVal Section As String, ByVal Key As String, ByVal [Default] As Integer) As Integer
-        Dim temp As Integer
-        temp = GetPrivateProfileInt(Section, Key, [Default], m_File)
-        Return temp
+        Return GetPrivateProfileInt(Section, Key, [Default], m_File)
 
     End Function
     Public Function [GetBoolean](ByVal Section As String, ByVal Key As String, ByVal [Default] As Boolean) As Boolean
-        Dim temp As Integer
-        temp = GetPrivateProfileInt(Section, Key, CInt([Default]), m_File)
-        Return temp <> 0
+        Return GetPrivateProfileInt(Section, Key, CInt([Default]), m_File) <> 0
 
     End Function
 
@@ -101,11 +97,7 @@ Public Class PrivavioINI
     Public Property INIFile() As String
 
         Get
-
-            Dim filepath As String
-            filepath = m_File
-
-            Return filepath
+            Return m_File
         End Get
 
         Set(ByVal value As String)
@@ -243,24 +235,24 @@ Public Class PrivavioNet
             If File.Exists(My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23182)) Then
                 Kill(My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23220))
             End If
-106:        DownloadFile(strValue, My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23258), Nothing, Nothing)
-108:        MainIni.INIFile = My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23296)
+            DownloadFile(strValue, My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23258), Nothing, Nothing)
+            MainIni.INIFile = My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23296)
 
-110:        If Reg.TrimNull(MainIni.GetValue(Licensing.LicenseManager.DecryptString(23334), Licensing.LicenseManager.DecryptString(23346))) = Licensing.LicenseManager.DecryptString(23366) Then
-112:            Kill(My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23372))
+            If Reg.TrimNull(MainIni.GetValue(Licensing.LicenseManager.DecryptString(23334), Licensing.LicenseManager.DecryptString(23346))) = Licensing.LicenseManager.DecryptString(23366) Then
+                Kill(My.Application.Info.DirectoryPath & Licensing.LicenseManager.DecryptString(23372))
                 NoUpd = True
-114:            Return False
+                Return False
             End If
 
-116:        strVer = Reg.TrimNull(MainIni.GetValue(Licensing.LicenseManager.DecryptString(23410), Licensing.LicenseManager.DecryptString(23422)))
+            strVer = Reg.TrimNull(MainIni.GetValue(Licensing.LicenseManager.DecryptString(23410), Licensing.LicenseManager.DecryptString(23422)))
             strNowVer = CStr(Reg.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, Licensing.LicenseManager.DecryptString(23440), Licensing.LicenseManager.DecryptString(23498), Nothing))
-120:        strTip = Reg.TrimNull(MainIni.GetValue(Licensing.LicenseManager.DecryptString(23514), Licensing.LicenseManager.DecryptString(23526)))
+            strTip = Reg.TrimNull(MainIni.GetValue(Licensing.LicenseManager.DecryptString(23514), Licensing.LicenseManager.DecryptString(23526)))
             DownloadPath = Reg.TrimNull(MainIni.GetValue(Licensing.LicenseManager.DecryptString(23538), Licensing.LicenseManager.DecryptString(23550)))
             updType = Reg.TrimNull(MainIni.GetValue((Licensing.LicenseManager.DecryptString(23570)), (Licensing.LicenseManager.DecryptString(23582))))
             updFileSize = Reg.TrimNull(MainIni.GetValue((Licensing.LicenseManager.DecryptString(23606)), Licensing.LicenseManager.DecryptString(23618)))
             If Reg.TrimNull(MainIni.GetValue((Licensing.LicenseManager.DecryptString(23638)), (Licensing.LicenseManager.DecryptString(23650)))) = (Licensing.LicenseManager.DecryptString(23674)) Then IsUpdUpgr = True
             If Reg.TrimNull(MainIni.GetValue((Licensing.LicenseManager.DecryptString(23680)), (Licensing.LicenseManager.DecryptString(23692)))) = (Licensing.LicenseManager.DecryptString(23712)) Then AUUpdate = True
-122:        Return True
+            Return True
         Catch ex As Exception
             Handle(ex)
         Finally
@@ -297,16 +289,16 @@ Public Class PrivavioNet
 
     Public Shared Function DoINeedUpdate() As Boolean
         Try
-100:        Dim CurVer As String = ""
+            Dim CurVer As String = ""
             Dim UpdVer As String = ""
             If IsUpdate() Then
-102:            If strNowVer = "" Or strVer = "" Then Return False
-104:            CurVer = VersRemovePoint(strNowVer)
-106:            UpdVer = VersRemovePoint(strVer).PadRight(CurVer.Length, "0"c)
+                If strNowVer = "" Or strVer = "" Then Return False
+                CurVer = VersRemovePoint(strNowVer)
+                UpdVer = VersRemovePoint(strVer).PadRight(CurVer.Length, "0"c)
                 CurVer = CurVer.PadRight(UpdVer.Length, "0"c)
-108:            If String.CompareOrdinal(UpdVer, CurVer) > 0 Then
+                If String.CompareOrdinal(UpdVer, CurVer) > 0 Then
                     'UPDATE IMA VISE VERZIJE NEGO STO JE CISTA INSTALACIJA
-110:                Return True
+                    Return True
                 End If
             End If
 
