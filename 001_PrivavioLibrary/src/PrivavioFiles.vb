@@ -59,11 +59,11 @@ Public Class PrivavioFiles
         Dim HighDateTime As Integer
     End Structure
     ''' <summary>
-    ''' This layout is what FindFirstFileA/FindNextFileA fill in. Field order, the 260 and 14
+    ''' This layout is what FindFirstFileA/FindNextFileA fill in. Field order, the MAX_PATH and 14
     ''' character sizes and the Integer widths must stay as they are, or the marshaled names and
     ''' sizes shift.
     ''' </summary>
-    Private Structure FindData2
+    Private Structure FindData
 
         Dim Attributes As Integer
 
@@ -77,7 +77,7 @@ Public Class PrivavioFiles
         Dim Reserved0 As Integer
         Dim Reserved1 As Integer
 
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> _
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=MAX_PATH)> _
         Dim FileName As String
 
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=14)> _
@@ -87,16 +87,16 @@ Public Class PrivavioFiles
     Private Const MAX_PATH As Integer = 260
     Private Const INVALID_VALUE As Integer = -1
     Private Const vbFileAttributeDirectory As Integer = 16
-    Private m_FindData As FindData2
-    Private Declare Function FindFirstFile Lib "kernel32" Alias "FindFirstFileA" (ByVal pathname As String, ByRef data As FindData2) As IntPtr
-    Private Declare Auto Function FindNextFile Lib "kernel32" Alias "FindNextFileA" (ByVal FFILE As IntPtr, ByRef data As FindData2) As Boolean
+    Private m_FindData As FindData
+    Private Declare Function FindFirstFile Lib "kernel32" Alias "FindFirstFileA" (ByVal pathname As String, ByRef data As FindData) As IntPtr
+    Private Declare Auto Function FindNextFile Lib "kernel32" Alias "FindNextFileA" (ByVal FFILE As IntPtr, ByRef data As FindData) As Boolean
     Private Declare Function FindClose Lib "kernel32" (ByVal hFile As IntPtr) As Boolean
     ''' <summary>
     ''' Recursively adds the sizes of all files under path to Total. Child names are joined to path
     ''' by plain concatenation, so path must already end with the separator GetSizeOf appends.
     ''' </summary>
     Private Sub GetDirectorySizeInternal(ByVal path As String, ByRef Total As Long)
-        Dim FFILE As Long, WFD As New FindData2, sPath As String
+        Dim FFILE As Long, WFD As New FindData, sPath As String
         sPath = path & PrivavioXor.GetString("DgAEHQAdAwkCU0lC")
         FFILE = FindFirstFile(sPath, WFD)
         If Not FFILE = INVALID_HANDLE_VALUE Then
@@ -140,7 +140,7 @@ Public Class PrivavioFiles
                 End If
             End If
 
-            Dim FFILE As Long, WFD As New FindData2, sPath As String, sFilename As String
+            Dim FFILE As Long, WFD As New FindData, sPath As String, sFilename As String
             sPath = path & PrivavioXor.GetString("DgAEHQAdAwkCU0sH")
             FFILE = FindFirstFile(sPath, WFD)
             If Not FFILE = INVALID_HANDLE_VALUE Then
@@ -196,10 +196,7 @@ Public Class PrivavioFiles
     Public Function ExtractFileIcon(ByRef File As String, Optional ByRef Index As Short = 0) As Integer
         If File = "" Then Return 0
 
-        Dim lResult As Integer
-
-        lResult = PrivavioFiles.ExtractIcon(0, File, Index)
-        Return lResult
+        Return PrivavioFiles.ExtractIcon(0, File, Index)
 
     End Function
     ''' <summary>
@@ -261,16 +258,10 @@ Public Class PrivavioFiles
     ''' </summary>
     Public Function GetLastFolderName(ByRef Folder As String) As String
         If Right(Folder, 1) = PrivavioXor.GetString("cQ==") Then Folder = Left(Folder, Len(Folder) - 1)
-        Dim RetStr As String = Right(Folder, Len(Folder) - InStrRev(Folder, PrivavioXor.GetString("cA==")))
-        Return RetStr
+        Return Right(Folder, Len(Folder) - InStrRev(Folder, PrivavioXor.GetString("cA==")))
     End Function
     Public Sub RunFile(ByRef FileName As String)
-
-        Dim nRet As Integer
-        ' Shell returns a process id, which is not used.
-        nRet = Shell(PrivavioXor.GetString("VQceRBQLQx8LBhNfGxkHWhJZXA==") & FileName, AppWinStyle.NormalFocus)
-
-
+        Shell(PrivavioXor.GetString("VQceRBQLQx8LBhNfGxkHWhJZXA==") & FileName, AppWinStyle.NormalFocus)
     End Sub
     ''' <summary>
     ''' Missing paths and any error give 0. Folders are summed recursively, and files use
@@ -1002,10 +993,7 @@ Public Class PrivavioFiles
         Dim WshShell, Shortcut As Object
         WshShell = CreateObject(PrivavioXor.GetString("PhECDBgBJUMsCQYbHggWFAIe"))
         Shortcut = WshShell.CreateShortcut(FileName)
-        Dim s As String
-        s = ""
-        s = CheckPath(Shortcut.WorkingDirectory)
-        Return s
+        Return CheckPath(Shortcut.WorkingDirectory)
     End Function
 
     Public Structure tDirectory
