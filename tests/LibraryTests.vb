@@ -127,7 +127,7 @@ Public Class LibraryTests
     Private Sub ResetExclusions()
         Reg.DeleteKeys(HKLM, smartyregistrysectionexceptions)
         Reg.DeleteKeys(HKLM, smartyregistrysectionfileexceptions)
-        ClearSettings(PrivavioSettings.sUser.GlobalUser, AppString, FileAppString)
+        ClearSettings(PrivavioSettings.sUser.GlobalUser, ExceptionsInitializedSetting, FileExceptionsInitializedSetting)
     End Sub
 
     <Fact>
@@ -135,7 +135,7 @@ Public Class LibraryTests
         ResetExclusions()
         Try
             PrivavioExclusions.InitExclusions()
-            Assert.NotNull(PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, AppString))
+            Assert.NotNull(PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, ExceptionsInitializedSetting))
             Assert.Contains("HKLM\system\setup", Reg.EnumRegValues(HKLM, smartyregistrysectionexceptions))
             ' The file defaults are written and loaded on the first run too.
             Assert.Contains("%windir%\fonts\", Reg.EnumRegValues(HKLM, smartyregistrysectionfileexceptions))

@@ -20,8 +20,8 @@ Public Module PrivavioExclusions
 
     ''' <summary>
     ''' InitUserKeys must run before InitRegExceptions, because the first-run defaults add per-user
-    ''' entries built from listUserKeys. InitRegExceptions tests and sets AppString, and
-    ''' InitFileExceptions FileAppString, so each sees its own first-run state.
+    ''' entries built from listUserKeys. InitRegExceptions tests and sets ExceptionsInitializedSetting, and
+    ''' InitFileExceptions FileExceptionsInitializedSetting, so each sees its own first-run state.
     ''' </summary>
     Public Sub InitExclusions()
         InitUserKeys()
@@ -72,7 +72,7 @@ Public Module PrivavioExclusions
         listFileExceptions = New List(Of String)
 
         'Get file exceptions from registry
-        If PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, FileAppString) Is Nothing Then
+        If PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, FileExceptionsInitializedSetting) Is Nothing Then
             'no file exceptions yet
             listFileExceptions.Add("%windir%\fonts\")
             listFileExceptions.Add("%windir%\java\")
@@ -147,7 +147,7 @@ Public Module PrivavioExclusions
             Next
 
             'Mark the key as initialized
-            PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, FileAppString, True, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+            PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, FileExceptionsInitializedSetting, True, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
 
         Else
             'Get new file exceptions
@@ -276,7 +276,7 @@ Public Module PrivavioExclusions
         listRegExceptions.Add("HKEY_USERS\S-1-5-19")
         listRegExceptions.Add("HKEY_USERS\S-1-5-20")
 
-        If PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, AppString) Is Nothing Then
+        If PrivavioSettings.GetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, ExceptionsInitializedSetting) Is Nothing Then
             listRegExceptions.Add("HKLM\software\microsoft\.netframework")
             listRegExceptions.Add("HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Policies\System\NoDispScrSavPage")
             listRegExceptions.Add("HKLM\Software\Microsoft\MSNP#0C\")
@@ -335,7 +335,7 @@ Public Module PrivavioExclusions
 
             ' Setting this marks the defaults as written, so later loads read the exceptions
             ' section instead.
-            PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, AppString, True, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+            PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.GlobalUser, ExceptionsInitializedSetting, True, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
         Else
             ' Only the value names under the exceptions section are read. These are added after
             ' the five fixed entries above.

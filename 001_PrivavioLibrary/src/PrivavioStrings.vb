@@ -16,12 +16,12 @@ Public Module PrivavioStrings
     ''' <summary>
     ''' Global setting that marks the default registry exceptions as written.
     ''' </summary>
-    Public Const AppString As String = "ExceptionsInitialized"
+    Public Const ExceptionsInitializedSetting As String = "ExceptionsInitialized"
 
     ''' <summary>
     ''' Global setting that marks the default file exceptions as written.
     ''' </summary>
-    Public Const FileAppString As String = "FileExceptionsInitialized"
+    Public Const FileExceptionsInitializedSetting As String = "FileExceptionsInitialized"
 
 End Module
 
