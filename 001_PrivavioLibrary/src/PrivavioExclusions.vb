@@ -20,8 +20,8 @@ Public Module PrivavioExclusions
 
     ''' <summary>
     ''' InitUserKeys must run before InitRegExceptions, because the first-run defaults add per-user
-    ''' entries built from listUserKeys. InitRegExceptions tests and sets ExceptionsInitializedSetting, and
-    ''' InitFileExceptions FileExceptionsInitializedSetting, so each sees its own first-run state.
+    ''' entries built from listUserKeys. InitRegExceptions tests and sets ExceptionsInitializedSetting,
+    ''' and InitFileExceptions FileExceptionsInitializedSetting, so each sees its own first-run state.
     ''' </summary>
     Public Sub InitExclusions()
         InitUserKeys()
