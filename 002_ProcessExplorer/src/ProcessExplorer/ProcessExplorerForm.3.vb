@@ -22,7 +22,7 @@ Partial Friend Class ProcessExplorerForm
 
                         Dim _str As String = ""
                         For Each I As ListViewItem In listProcess.Items
-                            If I.[Selected] Then
+                            If I.Selected Then
                                 If _str <> "" Then
                                     _str &= Microsoft.VisualBasic.ControlChars.NewLine
                                 End If
@@ -107,7 +107,7 @@ Partial Friend Class ProcessExplorerForm
         Try
             ' The timer is stopped so a slow refresh cannot be re-entered by the next tick. The
             ' Finally block restarts it even when the refresh fails.
-            Me.tmrProc.[Stop]()
+            Me.tmrProc.Stop()
             Me._processNames.Clear()
 
             Dim newName As String
@@ -140,11 +140,9 @@ Partial Friend Class ProcessExplorerForm
                 item = Me.listProcess.Items(proc.ProcessId().ToString() & "+" & proc.ParentProcessId().ToString())
 
                 If item IsNot Nothing Then
-                    Dim I As ProcessInfo = proc
-
                     ' This reads the fresh snapshot entry. Example: a CpuUsage of 0.125 gives
                     ' CInt(12.5) = 12, because CInt rounds halves to even.
-                    Dim percent As Integer = CInt(I.CpuUsage() * 100)
+                    Dim percent As Integer = CInt(proc.CpuUsage() * 100)
 
                     '只在数值不同时才更新
                     If Not item.SubItems(8).Text = percent.ToString() & Microsoft.VisualBasic.ControlChars.NullChar Then
@@ -159,7 +157,7 @@ Partial Friend Class ProcessExplorerForm
                 End If
             Next
 
-            For Each s As [String] In _processNames
+            For Each s As String In _processNames
 
                 Me.listProcess.Items.Remove(Me.listProcess.Items(s))
                 Me._itemKeys.Remove(s)
@@ -186,8 +184,8 @@ Partial Friend Class ProcessExplorerForm
             Dim hIconSmall As Integer = 0
             Dim strFilePath As String = ""
             Dim _description As String = ""
-            Dim itemName As [String] = ""
-            Dim fileSize As [String] = ""
+            Dim itemName As String = ""
+            Dim fileSize As String = ""
             Dim pid As String = ""
 
             Try
@@ -221,7 +219,7 @@ Partial Friend Class ProcessExplorerForm
             ' "0" is left for "no icon". Example: with 4 images the key is "5".
             PrivavioLibrary.PrivavioFiles.ExtractIconEx(strFilePath, 0, hIconLarge, hIconSmall, 1)
             If hIconSmall > 0 Then
-                itemIcon = CShort((imgStBig.Images.Count + 1))
+                itemIcon = CShort(imgStBig.Images.Count + 1)
 
                 Me.listProcess.AddIcon(itemIcon.ToString(), Icon.FromHandle(New IntPtr(hIconLarge)), Icon.FromHandle(New IntPtr(hIconSmall)))
             Else
@@ -321,7 +319,7 @@ Partial Friend Class ProcessExplorerForm
     Private Sub CenterLoadingPanel(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Resize
         Try
             ' The / operator gives a Double, and CInt rounds it to the nearest pixel.
-            Me.picLoading.Location = New Point(CInt((((Me.Width / 2) - (Me.picLoading.Width / 2)))), CInt((((Me.Height / 2) - (Me.picLoading.Height / 2)))))
+            Me.picLoading.Location = New Point(CInt(Me.Width / 2 - Me.picLoading.Width / 2), CInt(Me.Height / 2 - Me.picLoading.Height / 2))
         Catch ex As Exception
             PrivavioLibrary.PrivavioLog.Handle(ex)
         Finally
@@ -330,7 +328,7 @@ Partial Friend Class ProcessExplorerForm
 
     Private Sub CenterTerminatingPanel(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Resize
         Try
-            Me.picTerminating.Location = New Point((CInt((((Me.Width / 2) - (Me.picTerminating.Width / 2))))), CInt((((Me.Height / 2) - (Me.picTerminating.Height / 2)))))
+            Me.picTerminating.Location = New Point(CInt(Me.Width / 2 - Me.picTerminating.Width / 2), CInt(Me.Height / 2 - Me.picTerminating.Height / 2))
         Catch ex As Exception
             PrivavioLibrary.PrivavioLog.Handle(ex)
         Finally
