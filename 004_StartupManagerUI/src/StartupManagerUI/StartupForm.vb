@@ -28,111 +28,111 @@ Partial Friend Class StartupForm
         Try
             ' The names are gathered before anything is removed, so the list is changed only after
             ' the loop over SelectedItems has finished.
-            Dim h As New List(Of String)
+            Dim selectedNames As New List(Of String)
             Me.IsIdle = False
-            For Each v As ListViewItem In Me.ListItems.SelectedItems
-                h.Add(v.Name)
+            For Each selectedItem As ListViewItem In Me.ListItems.SelectedItems
+                selectedNames.Add(selectedItem.Name)
             Next
-            Dim i As String = ""
-            Dim j As String = ""
-            Dim k As String = ""
-            Dim l As String = ""
-            Dim s As PrivavioRegistry.ERegistryClassConstants
+            Dim itemName As String = ""
+            Dim keyPath As String = ""
+            Dim entryName As String = ""
+            Dim folderKey As String = ""
+            Dim rootKey As PrivavioRegistry.ERegistryClassConstants
             If MsgBox(PrivavioLang.lang.GetValue(StringTable.GetString(5328), StringTable.GetString(5362)), MsgBoxStyle.Question Or MsgBoxStyle.Critical Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Me.IsIdle = False
-                For Each r As ListViewItem In Me.ListItems.SelectedItems
+                For Each item As ListViewItem In Me.ListItems.SelectedItems
                     ' The 64-bit view is set again for every item from its group, because the flag
                     ' is shared and would otherwise carry over from the previous item. Or
                     ' evaluates both sides, so an item with no group throws here, and the Catch
                     ' ends the whole pass.
-                    If r.Group.Name = Me.Group64Primary.Name Or r.Group.Name = Me.Group64Secondary.Name Then
+                    If item.Group.Name = Me.Group64Primary.Name Or item.Group.Name = Me.Group64Secondary.Name Then
                         Privavio64bit.x64BitMode = True
                     Else
                         Privavio64bit.x64BitMode = False
                     End If
-                    i = r.Name
-                    ' k is the text between the two markers. If the first marker is missing,
-                    ' IndexOf gives -1, so k starts at index 0. If the second is missing,
+                    itemName = item.Name
+                    ' entryName is the text between the two markers. If the first marker is
+                    ' missing, IndexOf gives -1, so it starts at index 0. If the second is missing,
                     ' Substring throws and the remaining items are skipped.
-                    k = i.Substring(i.IndexOf(StringTable.GetString(5368)) + 1)
-                    k = k.Substring(0, k.IndexOf(StringTable.GetString(5374)))
-                    If i.Contains(StringTable.GetString(5380)) Then
-                        If i.Contains(StringTable.GetString(5394)) And Not i.Contains(StringTable.GetString(5408)) Then
-                            j = StringTable.GetString(5432)
-                        ElseIf i.Contains(StringTable.GetString(5526)) And Not i.Contains(StringTable.GetString(5548)) Then
-                            j = StringTable.GetString(5572)
-                        ElseIf i.Contains(StringTable.GetString(5674)) And i.Contains(StringTable.GetString(5688)) Then
-                            If i.Contains(StringTable.GetString(5712)) Then
-                                j = StringTable.GetString(5736)
+                    entryName = itemName.Substring(itemName.IndexOf(StringTable.GetString(5368)) + 1)
+                    entryName = entryName.Substring(0, entryName.IndexOf(StringTable.GetString(5374)))
+                    If itemName.Contains(StringTable.GetString(5380)) Then
+                        If itemName.Contains(StringTable.GetString(5394)) And Not itemName.Contains(StringTable.GetString(5408)) Then
+                            keyPath = StringTable.GetString(5432)
+                        ElseIf itemName.Contains(StringTable.GetString(5526)) And Not itemName.Contains(StringTable.GetString(5548)) Then
+                            keyPath = StringTable.GetString(5572)
+                        ElseIf itemName.Contains(StringTable.GetString(5674)) And itemName.Contains(StringTable.GetString(5688)) Then
+                            If itemName.Contains(StringTable.GetString(5712)) Then
+                                keyPath = StringTable.GetString(5736)
                             Else
-                                j = StringTable.GetString(5842)
+                                keyPath = StringTable.GetString(5842)
                             End If
-                        ElseIf i.Contains(StringTable.GetString(5908)) And i.Contains(StringTable.GetString(5930)) Then
-                            j = StringTable.GetString(5954)
+                        ElseIf itemName.Contains(StringTable.GetString(5908)) And itemName.Contains(StringTable.GetString(5930)) Then
+                            keyPath = StringTable.GetString(5954)
                         End If
-                        Dim u As Boolean
-                        If i.Contains(StringTable.GetString(6028)) Then
-                            s = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
-                        ElseIf i.Contains(StringTable.GetString(6044)) Then
-                            s = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
+                        Dim was32BitMode As Boolean
+                        If itemName.Contains(StringTable.GetString(6028)) Then
+                            rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
+                        ElseIf itemName.Contains(StringTable.GetString(6044)) Then
+                            rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
                         End If
-                        If i.Contains(StringTable.GetString(6060)) Then
-                            u = Not Privavio64bit.x64BitMode
+                        If itemName.Contains(StringTable.GetString(6060)) Then
+                            was32BitMode = Not Privavio64bit.x64BitMode
                             If Use64BitRegistry Then
                                 If Not Privavio64bit.x64BitMode Then
                                     Privavio64bit.x64BitMode = True
                                 End If
                             End If
                             ' This branch removes a whole key under HKEY_LOCAL_MACHINE, whatever
-                            ' hive s holds, with k appended to the path j.
-                            Me.Registry.DeleteKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, j & StringTable.GetString(6084) & k)
+                            ' hive rootKey holds, with entryName appended to keyPath.
+                            Me.Registry.DeleteKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, keyPath & StringTable.GetString(6084) & entryName)
                             If Use64BitRegistry Then
-                                If u Then
+                                If was32BitMode Then
                                     If Privavio64bit.x64BitMode Then
                                         Privavio64bit.x64BitMode = False
                                     End If
                                 End If
                             End If
                         Else
-                            ' Only the value named k is removed here; the key j itself stays.
-                            Me.Registry.DeleteValue(s, j, k)
+                            ' Only the value named entryName is removed here; the key itself stays.
+                            Me.Registry.DeleteValue(rootKey, keyPath, entryName)
                         End If
-                    ElseIf i.Contains(StringTable.GetString(6090)) Then
-                        If i.Contains(StringTable.GetString(6114)) Then
-                            s = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
-                            If i.Contains(StringTable.GetString(6128)) Then
-                                l = StringTable.GetString(6152) & Me.Folders.CommonStartUp.Replace(StringTable.GetString(6266), StringTable.GetString(6272)) & StringTable.GetString(6278) & k & StringTable.GetString(6284)
+                    ElseIf itemName.Contains(StringTable.GetString(6090)) Then
+                        If itemName.Contains(StringTable.GetString(6114)) Then
+                            rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
+                            If itemName.Contains(StringTable.GetString(6128)) Then
+                                folderKey = StringTable.GetString(6152) & Me.Folders.CommonStartUp.Replace(StringTable.GetString(6266), StringTable.GetString(6272)) & StringTable.GetString(6278) & entryName & StringTable.GetString(6284)
                             End If
-                        ElseIf i.Contains(StringTable.GetString(6296)) Then
-                            s = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
-                            If i.Contains(StringTable.GetString(6308)) Then
-                                l = StringTable.GetString(6332) & Me.Folders.StartUp.Replace(StringTable.GetString(6446), StringTable.GetString(6452)) & StringTable.GetString(6458) & k & StringTable.GetString(6464)
+                        ElseIf itemName.Contains(StringTable.GetString(6296)) Then
+                            rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
+                            If itemName.Contains(StringTable.GetString(6308)) Then
+                                folderKey = StringTable.GetString(6332) & Me.Folders.StartUp.Replace(StringTable.GetString(6446), StringTable.GetString(6452)) & StringTable.GetString(6458) & entryName & StringTable.GetString(6464)
                             End If
                         End If
-                        If i.Contains(StringTable.GetString(6476)) Then
-                            ' The key in l is always removed from HKEY_LOCAL_MACHINE, even when s
+                        If itemName.Contains(StringTable.GetString(6476)) Then
+                            ' folderKey is always removed from HKEY_LOCAL_MACHINE, even when rootKey
                             ' was set to HKEY_CURRENT_USER above.
-                            Me.Registry.DeleteKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, l)
+                            Me.Registry.DeleteKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, folderKey)
                         Else
-                            Me.Registry.DeleteValue(s, StringTable.GetString(6500), k)
+                            Me.Registry.DeleteValue(rootKey, StringTable.GetString(6500), entryName)
                         End If
-                    ElseIf i.Contains(StringTable.GetString(6586)) Then
-                        ' The file path is the startup folder with k appended, so k must be the
-                        ' file name as stored in the item's Name.
-                        Me.FileManager.RemoveFile(Me.Folders.CommonStartUp & StringTable.GetString(6600) & k, False)
-                    ElseIf i.Contains(StringTable.GetString(6606)) Then
-                        Me.FileManager.RemoveFile(Me.Folders.StartUp & StringTable.GetString(6618) & k, False)
+                    ElseIf itemName.Contains(StringTable.GetString(6586)) Then
+                        ' The file path is the startup folder with entryName appended, so it must
+                        ' be the file name as stored in the item's Name.
+                        Me.FileManager.RemoveFile(Me.Folders.CommonStartUp & StringTable.GetString(6600) & entryName, False)
+                    ElseIf itemName.Contains(StringTable.GetString(6606)) Then
+                        Me.FileManager.RemoveFile(Me.Folders.StartUp & StringTable.GetString(6618) & entryName, False)
                     End If
                 Next
                 ' Items are removed by their Name key, so that key must still match the name
                 ' gathered before the loop.
-                For Each r As String In h
-                    Me.ListItems.Items.Remove(Me.ListItems.Items.Item(r))
+                For Each selectedName As String In selectedNames
+                    Me.ListItems.Items.Remove(Me.ListItems.Items.Item(selectedName))
                 Next
                 Me.RefreshStatus()
             End If
-        Catch t As Exception
-            PrivavioLog.Handle(t)
+        Catch ex As Exception
+            PrivavioLog.Handle(ex)
         Finally
             ' However the pass ends (No at the prompt, done, or an error), the form is idle again
             ' and the 64-bit view set for the last item is switched back off.
@@ -149,110 +149,110 @@ Partial Friend Class StartupForm
         If StringTable.GetFlag(32) Then
             Try
                 Me.IsIdle = False
-                Dim j As String = ""
-                Dim k As String = ""
-                Dim l As String = ""
-                Dim m As String = ""
-                Dim s As PrivavioRegistry.ERegistryClassConstants
-                For Each u As ListViewItem In Me.ListItems.Items
-                    If u.Tag Is Nothing Then
+                Dim keyPath As String = ""
+                Dim entryName As String = ""
+                Dim hideGroup As String = ""
+                Dim targetPath As String = ""
+                Dim rootKey As PrivavioRegistry.ERegistryClassConstants
+                For Each item As ListViewItem In Me.ListItems.Items
+                    If item.Tag Is Nothing Then
                         Continue For
                     End If
                     ' Tag is cleared before the change is applied, so each item is handled once
                     ' per pass even if a later step throws.
-                    u.Tag = Nothing
-                    If u.Group.Name = Me.Group64Primary.Name Or u.Group.Name = Me.Group64Secondary.Name Then
+                    item.Tag = Nothing
+                    If item.Group.Name = Me.Group64Primary.Name Or item.Group.Name = Me.Group64Secondary.Name Then
                         Privavio64bit.x64BitMode = True
                     Else
                         Privavio64bit.x64BitMode = False
                     End If
-                    If Not u.Checked Then
-                        Dim r As String = u.Name
-                        If r.Contains(StringTable.GetString(6624)) Then
+                    If Not item.Checked Then
+                        Dim itemName As String = item.Name
+                        If itemName.Contains(StringTable.GetString(6624)) Then
                             ' The suffix appended below marks an item as already disabled. Testing
                             ' for it here keeps a second pass from disabling it twice.
-                            If Not r.Contains(StringTable.GetString(6638)) Then
-                                k = r.Substring(r.IndexOf(StringTable.GetString(6662)) + 1)
-                                k = k.Substring(0, k.IndexOf(StringTable.GetString(6668)))
-                                If r.Contains(StringTable.GetString(6674)) Then
-                                    s = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
-                                ElseIf r.Contains(StringTable.GetString(6690)) Then
-                                    s = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
+                            If Not itemName.Contains(StringTable.GetString(6638)) Then
+                                entryName = itemName.Substring(itemName.IndexOf(StringTable.GetString(6662)) + 1)
+                                entryName = entryName.Substring(0, entryName.IndexOf(StringTable.GetString(6668)))
+                                If itemName.Contains(StringTable.GetString(6674)) Then
+                                    rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
+                                ElseIf itemName.Contains(StringTable.GetString(6690)) Then
+                                    rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
                                 End If
-                                If r.Contains(StringTable.GetString(6706)) Then
-                                    j = StringTable.GetString(6720)
-                                ElseIf r.Contains(StringTable.GetString(6814)) Then
-                                    j = StringTable.GetString(6836)
+                                If itemName.Contains(StringTable.GetString(6706)) Then
+                                    keyPath = StringTable.GetString(6720)
+                                ElseIf itemName.Contains(StringTable.GetString(6814)) Then
+                                    keyPath = StringTable.GetString(6836)
                                 End If
-                                Me.DisableRegistryEntry(s, j, k)
+                                Me.DisableRegistryEntry(rootKey, keyPath, entryName)
                                 ' The Name is kept in step with the item's state, so later
                                 ' Contains tests send the item down the right branch.
-                                u.Name = u.Name & StringTable.GetString(6938)
+                                item.Name = item.Name & StringTable.GetString(6938)
                             End If
-                        ElseIf Not r.Contains(StringTable.GetString(6962)) Then
-                            k = r.Substring(r.IndexOf(StringTable.GetString(6986)) + 1)
-                            k = k.Substring(0, k.IndexOf(StringTable.GetString(6992)))
-                            If r.Contains(StringTable.GetString(6998)) Then
-                                j = StringTable.GetString(7012)
+                        ElseIf Not itemName.Contains(StringTable.GetString(6962)) Then
+                            entryName = itemName.Substring(itemName.IndexOf(StringTable.GetString(6986)) + 1)
+                            entryName = entryName.Substring(0, entryName.IndexOf(StringTable.GetString(6992)))
+                            If itemName.Contains(StringTable.GetString(6998)) Then
+                                keyPath = StringTable.GetString(7012)
                             Else
-                                j = StringTable.GetString(7026)
+                                keyPath = StringTable.GetString(7026)
                             End If
                             ' SubItems(3) must exist. An item with fewer than four sub-items
                             ' throws, and the rest of the pass is skipped.
-                            m = u.SubItems(3).Text
-                            If j = StringTable.GetString(7038) Then
-                                ' The category j decides which startup folder the file name k is
-                                ' joined to.
-                                k = Me.Folders.CommonStartUp & StringTable.GetString(7052) & k
+                            targetPath = item.SubItems(3).Text
+                            If keyPath = StringTable.GetString(7038) Then
+                                ' The category keyPath decides which startup folder the file name
+                                ' entryName is joined to.
+                                entryName = Me.Folders.CommonStartUp & StringTable.GetString(7052) & entryName
                             Else
-                                k = Me.Folders.StartUp & StringTable.GetString(7058) & k
+                                entryName = Me.Folders.StartUp & StringTable.GetString(7058) & entryName
                             End If
-                            Me.RegisterFileEntry(k, j, m)
-                            u.Name = u.Name & StringTable.GetString(7064)
+                            Me.RegisterFileEntry(entryName, keyPath, targetPath)
+                            item.Name = item.Name & StringTable.GetString(7064)
                         End If
                     Else
-                        Dim r As String = u.Name
-                        If r.Contains(StringTable.GetString(7088)) Then
-                            If r.Contains(StringTable.GetString(7102)) Then
-                                k = r.Substring(r.IndexOf(StringTable.GetString(7126)) + 1)
-                                k = k.Substring(0, k.IndexOf(StringTable.GetString(7132)))
-                                If r.Contains(StringTable.GetString(7138)) Then
-                                    s = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
-                                ElseIf r.Contains(StringTable.GetString(7154)) Then
-                                    s = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
+                        Dim itemName As String = item.Name
+                        If itemName.Contains(StringTable.GetString(7088)) Then
+                            If itemName.Contains(StringTable.GetString(7102)) Then
+                                entryName = itemName.Substring(itemName.IndexOf(StringTable.GetString(7126)) + 1)
+                                entryName = entryName.Substring(0, entryName.IndexOf(StringTable.GetString(7132)))
+                                If itemName.Contains(StringTable.GetString(7138)) Then
+                                    rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE
+                                ElseIf itemName.Contains(StringTable.GetString(7154)) Then
+                                    rootKey = PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
                                 End If
-                                If r.Contains(StringTable.GetString(7170)) Then
-                                    j = StringTable.GetString(7184)
-                                    If r.Contains(StringTable.GetString(7278)) Then
-                                        l = StringTable.GetString(7302)
+                                If itemName.Contains(StringTable.GetString(7170)) Then
+                                    keyPath = StringTable.GetString(7184)
+                                    If itemName.Contains(StringTable.GetString(7278)) Then
+                                        hideGroup = StringTable.GetString(7302)
                                     Else
-                                        l = StringTable.GetString(7408)
+                                        hideGroup = StringTable.GetString(7408)
                                     End If
-                                ElseIf r.Contains(StringTable.GetString(7474)) Then
-                                    j = StringTable.GetString(7496)
-                                    l = StringTable.GetString(7598)
+                                ElseIf itemName.Contains(StringTable.GetString(7474)) Then
+                                    keyPath = StringTable.GetString(7496)
+                                    hideGroup = StringTable.GetString(7598)
                                 End If
-                                Me.MoveRegistryValue(s, j, l, k)
+                                Me.MoveRegistryValue(rootKey, keyPath, hideGroup, entryName)
                                 ' The disabled marker is removed from the Name, which undoes the
                                 ' suffix added when the item was disabled.
-                                u.Name = Replace(u.Name, StringTable.GetString(7672), "")
+                                item.Name = Replace(item.Name, StringTable.GetString(7672), "")
                             End If
-                        ElseIf r.Contains(StringTable.GetString(7696)) Then
-                            k = r.Substring(r.IndexOf(StringTable.GetString(7720)) + 1)
-                            k = k.Substring(0, k.IndexOf(StringTable.GetString(7726)))
-                            If r.Contains(StringTable.GetString(7732)) Then
-                                j = StringTable.GetString(7746)
+                        ElseIf itemName.Contains(StringTable.GetString(7696)) Then
+                            entryName = itemName.Substring(itemName.IndexOf(StringTable.GetString(7720)) + 1)
+                            entryName = entryName.Substring(0, entryName.IndexOf(StringTable.GetString(7726)))
+                            If itemName.Contains(StringTable.GetString(7732)) Then
+                                keyPath = StringTable.GetString(7746)
                             Else
-                                j = StringTable.GetString(7760)
+                                keyPath = StringTable.GetString(7760)
                             End If
-                            m = u.SubItems(3).Text
-                            If j = StringTable.GetString(7772) Then
-                                k = Me.Folders.CommonStartUp & StringTable.GetString(7786) & k
+                            targetPath = item.SubItems(3).Text
+                            If keyPath = StringTable.GetString(7772) Then
+                                entryName = Me.Folders.CommonStartUp & StringTable.GetString(7786) & entryName
                             Else
-                                k = Me.Folders.StartUp & StringTable.GetString(7792) & k
+                                entryName = Me.Folders.StartUp & StringTable.GetString(7792) & entryName
                             End If
-                            Me.ConvertToShortcut(k, j, m)
-                            u.Name = Replace(u.Name, StringTable.GetString(7798), "")
+                            Me.ConvertToShortcut(entryName, keyPath, targetPath)
+                            item.Name = Replace(item.Name, StringTable.GetString(7798), "")
                         End If
                     End If
                 Next
@@ -266,8 +266,8 @@ Partial Friend Class StartupForm
                 ' ReloadPending is cleared only after every changed item has been applied.
                 Me.ReloadPending = False
                 Me.IsIdle = True
-            Catch q As Exception
-                PrivavioLog.Handle(q)
+            Catch ex As Exception
+                PrivavioLog.Handle(ex)
             Finally
             End Try
         End If
