@@ -8,99 +8,99 @@ Partial Friend Class StartupForm
     ''' Builds RunKey &gt; Monitor (CodeInjection, Disabled) and RunKey &gt; Winstart (Shell with
     ''' DNS and BHO, APC-Services with Tasks and LimitRam), one node for each section that
     ''' LoadNodeItems reads. It expects an empty tree, since
-    ''' later steps reach nodes by position through treee.Nodes(0). An exception is logged and
+    ''' later steps reach nodes by position through tree.Nodes(0). An exception is logged and
     ''' leaves the tree partly built.
     ''' </summary>
-    Private Sub PopulateTree(ByRef treee As DevComponents.AdvTree.AdvTree)
+    Private Sub PopulateTree(ByRef tree As DevComponents.AdvTree.AdvTree)
         Try
             Dim MyFont As Font = DirectCast(Control.DefaultFont.Clone, Font)
             MyFont = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeName(MyFont, "Microsoft Sans Serif")
             MyFont = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeSize(MyFont, 10)
             MyFont = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeGdiCharSet(MyFont, CByte(PrivavioLang.currFontChar))
 
-            Dim mrn As DevComponents.AdvTree.NodeCollection
-            Dim nnNew As DevComponents.AdvTree.Node
+            Dim nodes As DevComponents.AdvTree.NodeCollection
+            Dim runKeyNode As DevComponents.AdvTree.Node
 
-            nnNew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("RunKey", "RunKey"))
-            nnNew.ImageIndex = 0
+            runKeyNode = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("RunKey", "RunKey"))
+            runKeyNode.ImageIndex = 0
 
-            nnNew.Name = "RunKey"
-            treee.Nodes.Add(nnNew)
-            mrn = nnNew.Nodes
+            runKeyNode.Name = "RunKey"
+            tree.Nodes.Add(runKeyNode)
+            nodes = runKeyNode.Nodes
 
-            Dim streach As DevComponents.AdvTree.Node
-            streach = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Monitor", "Monitor"))
-            streach.Name = "Monitor"
-            streach.ImageExpandedIndex = 2
-            streach.ImageIndex = 1
+            Dim monitorNode As DevComponents.AdvTree.Node
+            monitorNode = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Monitor", "Monitor"))
+            monitorNode.Name = "Monitor"
+            monitorNode.ImageExpandedIndex = 2
+            monitorNode.ImageIndex = 1
 
-            mrn.Add(streach)
+            nodes.Add(monitorNode)
 
-            Dim nnMew As DevComponents.AdvTree.Node
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("CodeInjection", "CodeInjection"))
-            nnMew.Name = "CodeInjection"
-            nnMew.ImageExpandedIndex = 3
-            nnMew.ImageIndex = 3
-            streach.Nodes.Add(nnMew)
+            Dim node As DevComponents.AdvTree.Node
+            node = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("CodeInjection", "CodeInjection"))
+            node.Name = "CodeInjection"
+            node.ImageExpandedIndex = 3
+            node.ImageIndex = 3
+            monitorNode.Nodes.Add(node)
 
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Disabled", "Disabled"))
-            nnMew.Name = "Disabled"
-            nnMew.ImageExpandedIndex = 4
-            nnMew.ImageIndex = 4
-            streach.Nodes.Add(nnMew)
+            node = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Disabled", "Disabled"))
+            node.Name = "Disabled"
+            node.ImageExpandedIndex = 4
+            node.ImageIndex = 4
+            monitorNode.Nodes.Add(node)
 
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Winstart", "Winstart"))
-            nnMew.Name = "Winstart"
-            nnMew.ImageExpandedIndex = 5
-            nnMew.ImageIndex = 5
+            node = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Winstart", "Winstart"))
+            node.Name = "Winstart"
+            node.ImageExpandedIndex = 5
+            node.ImageIndex = 5
             ' Nodes(0) is the RunKey node only if the tree had no nodes before this call.
             ' Winstart becomes its second child, after Monitor.
-            treee.Nodes(0).Nodes.Add(nnMew)
+            tree.Nodes(0).Nodes.Add(node)
 
-            mrn = streach.Nodes
+            nodes = monitorNode.Nodes
 
-            Dim scoped As DevComponents.AdvTree.NodeCollection
+            Dim childNodes As DevComponents.AdvTree.NodeCollection
 
-            nnMew = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Shell", "Shell"))
-            nnMew.Name = "Shell"
-            nnMew.ImageIndex = 3
+            node = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Shell", "Shell"))
+            node.Name = "Shell"
+            node.ImageIndex = 3
             ' Nodes(1) is Winstart only because Monitor and Winstart were added in that order.
             ' Reordering them would put Shell under Monitor.
-            treee.Nodes(0).Nodes(1).Nodes.Add(nnMew)
+            tree.Nodes(0).Nodes(1).Nodes.Add(node)
 
-            scoped = nnMew.Nodes
+            childNodes = node.Nodes
 
-            Dim yonchan As DevComponents.AdvTree.Node
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("DNS", "DNS"))
-            yonchan.Name = "DNS"
-            yonchan.ImageExpandedIndex = 2
-            yonchan.ImageIndex = 1
-            scoped.Add(yonchan)
+            Dim childNode As DevComponents.AdvTree.Node
+            childNode = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("DNS", "DNS"))
+            childNode.Name = "DNS"
+            childNode.ImageExpandedIndex = 2
+            childNode.ImageIndex = 1
+            childNodes.Add(childNode)
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("BHO", "BHO"))
-            yonchan.Name = "BHO"
-            yonchan.ImageExpandedIndex = 2
-            yonchan.ImageIndex = 1
-            scoped.Add(yonchan)
+            childNode = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("BHO", "BHO"))
+            childNode.Name = "BHO"
+            childNode.ImageExpandedIndex = 2
+            childNode.ImageIndex = 1
+            childNodes.Add(childNode)
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("APC-Services", "APC-Services"))
-            yonchan.Name = "APC-Services"
-            yonchan.ImageIndex = 4
-            treee.Nodes(0).Nodes(1).Nodes.Add(yonchan)
+            childNode = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("APC-Services", "APC-Services"))
+            childNode.Name = "APC-Services"
+            childNode.ImageIndex = 4
+            tree.Nodes(0).Nodes(1).Nodes.Add(childNode)
 
-            scoped = yonchan.Nodes
+            childNodes = childNode.Nodes
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Tasks", "Tasks"))
-            yonchan.Name = "Tasks"
-            yonchan.ImageExpandedIndex = 2
-            yonchan.ImageIndex = 1
-            scoped.Add(yonchan)
+            childNode = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("Tasks", "Tasks"))
+            childNode.Name = "Tasks"
+            childNode.ImageExpandedIndex = 2
+            childNode.ImageIndex = 1
+            childNodes.Add(childNode)
 
-            yonchan = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("LimitRam", "LimitRam"))
-            yonchan.Name = "LimitRam"
-            yonchan.ImageExpandedIndex = 2
-            yonchan.ImageIndex = 1
-            scoped.Add(yonchan)
+            childNode = New DevComponents.AdvTree.Node(PrivavioLang.lang.GetValue("LimitRam", "LimitRam"))
+            childNode.Name = "LimitRam"
+            childNode.ImageExpandedIndex = 2
+            childNode.ImageIndex = 1
+            childNodes.Add(childNode)
 
         Catch ex As Exception
             PrivavioLog.Handle(ex)
