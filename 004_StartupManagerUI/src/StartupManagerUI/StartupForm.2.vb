@@ -295,8 +295,7 @@ Partial Friend Class StartupForm
             Else
                 rootKey = PrivavioLibrary.PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
             End If
-            entryName = shortcutPath
-            entryName = FileManager.GetFileName(entryName, False)
+            entryName = FileManager.GetFileName(shortcutPath, False)
             ' The 64-bit mode is switched off only if it was on, and switched back on (in the
             ' Finally, so also after an error) only in that case, so a caller already in 32-bit
             ' mode stays there.
@@ -335,8 +334,7 @@ Partial Friend Class StartupForm
                 startupFolder = Folders.StartUp
                 rootKey = PrivavioLibrary.PrivavioRegistry.ERegistryClassConstants.HKEY_CURRENT_USER
             End If
-            entryName = valueName
-            entryName = FileManager.GetFileName(entryName, False)
+            entryName = FileManager.GetFileName(valueName, False)
             ' Same save-and-restore of the 64-bit mode as in RegisterFileEntry.
             If Use64BitRegistry AndAlso PrivavioLibrary.Privavio64bit.x64BitMode Then
                 PrivavioLibrary.Privavio64bit.x64BitMode = False

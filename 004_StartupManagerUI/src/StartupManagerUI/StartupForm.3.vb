@@ -49,8 +49,8 @@ Partial Friend Class StartupForm
                     Registry.SetRegValue(RootKey, RegName, FileName, ComTemp, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
                     Registry.DeleteValue(RootKey, HideGroup, FileName)
                 End If
-            Catch rbnew As Exception
-                PrivavioLibrary.PrivavioLog.Handle(rbnew)
+            Catch ex As Exception
+                PrivavioLibrary.PrivavioLog.Handle(ex)
             Finally
                 If Use64BitRegistry = True AndAlso x64BitMode Then
                     PrivavioLibrary.Privavio64bit.x64BitMode = False
@@ -187,8 +187,8 @@ Partial Friend Class StartupForm
                                 pnode = ListItems.Items.Add(StringTable.GetValue(10000) & ItemName & StringTable.GetValue(10056) & FileName & CStr(_itemCount), AppName, myicon)
                                 pnode.ImageKey = myicon
 
-                                ' FileName was set at 130 or 133 from the location test, so it
-                                ' picks the group here.
+                                ' FileName was set by the location test above, so it picks the
+                                ' group here.
                                 If FileName = StringTable.GetValue(10062) Then
                                     pnode.Group = _commonGroup
                                 Else
@@ -295,7 +295,7 @@ Partial Friend Class StartupForm
                                     AppCompany = PrivavioLibrary.PrivavioLang.lang.GetValue(StringTable.GetValue(10258), StringTable.GetValue(10278))
                                 End If
                                 ' String2 is wrapped here, before it goes into the item key and
-                                ' the group test at 274. The test compares against the wrapped
+                                ' the group test below. The test compares against the wrapped
                                 ' form.
                                 String2 = StringTable.GetValue(10286) & String2 & StringTable.GetValue(10292)
                                 ' CStr(GlobalCounter) makes item keys differ when the same name
@@ -508,8 +508,8 @@ Partial Friend Class StartupForm
                     ' path.
                     UpdateCounters()
                 End If
-            Catch rbearun As Exception
-                PrivavioLibrary.PrivavioLog.Handle(rbearun)
+            Catch ex As Exception
+                PrivavioLibrary.PrivavioLog.Handle(ex)
             Finally
             End Try
         End If

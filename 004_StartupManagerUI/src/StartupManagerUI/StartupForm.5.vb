@@ -14,8 +14,6 @@ Partial Friend Class StartupForm
     ''' adding to the same list.
     ''' </summary>
     Private Sub LoadNodeItems(ByVal sender As Object, ByVal e As DevComponents.AdvTree.TreeNodeMouseEventArgs) Handles treeSections.NodeClick
-        Dim b As Boolean
-
         Try
 
 
@@ -42,10 +40,9 @@ Partial Friend Class StartupForm
             ' Unlike _loadedCount and _itemCount, this is reset on every pass.
             _iconCount = 0
 
-            b = True
             ' Called with True before any scan and with False only after the list is finished,
             ' which happens in the innermost pass.
-            Privavio64bit.Disable64Redirection(b)
+            Privavio64bit.Disable64Redirection(True)
 
             ' Stays False for the whole load, across both passes.
             IsIdle = False
@@ -276,8 +273,7 @@ Partial Friend Class StartupForm
         System.Windows.Forms.Cursor.Current = Cursors.Default
         Application.DoEvents()
 
-        b = False
-        Privavio64bit.Disable64Redirection(b)
+        Privavio64bit.Disable64Redirection(False)
 
 
         ' Counts the whole list after both passes. Example: 12 entries gives "12 " followed by the

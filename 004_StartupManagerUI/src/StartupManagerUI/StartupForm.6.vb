@@ -17,7 +17,6 @@ Partial Friend Class StartupForm
         Dim btn As ButtonItem
         Dim curLVItem As ListViewItem
         Dim TargetPath As String
-        Dim has64BitOS As Boolean
 
         Try
 
@@ -42,10 +41,8 @@ Partial Friend Class StartupForm
                      buttonConStartApp.Name
                     Try
                         If Me.ListItems.SelectedItems.Count > 0 Then
-                            has64BitOS = True
-                            ' The True/False pair around Shell brackets the launch only. The flag
-                            ' is passed as a variable and reset to False for the second call.
-                            Privavio64bit.Disable64Redirection(has64BitOS)
+                            ' The True/False pair around Shell brackets the launch only.
+                            Privavio64bit.Disable64Redirection(True)
 
                             Cursor.Current = Cursors.WaitCursor
 
@@ -60,14 +57,12 @@ Partial Friend Class StartupForm
                             Shell(PathName:=TargetPath, Style:=AppWinStyle.NormalFocus, Wait:=False)
 
                             Cursor.Current = Cursors.Default
-                            has64BitOS = False
-                            Privavio64bit.Disable64Redirection(has64BitOS)
+                            Privavio64bit.Disable64Redirection(False)
                         End If
                     Catch ex As Exception
                         ' A failed launch is logged, and the cursor and redirection are restored.
                         Cursor.Current = Cursors.Default
-                        has64BitOS = False
-                        Privavio64bit.Disable64Redirection(has64BitOS)
+                        Privavio64bit.Disable64Redirection(False)
                         PrivavioLog.Handle(ex)
                     End Try
 
