@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports PrivavioLibrary
 Imports Xunit
 
-''' <summary>Jobs 1-8 of the library (001) and secure delete (003), then their rules and error paths.</summary>
+''' <summary>The library (001) and secure delete (003): their jobs, then their rules and error paths.</summary>
 Public Class LibraryTests
     Implements IDisposable
 
@@ -43,9 +43,9 @@ Public Class LibraryTests
         Next
     End Sub
 
-    ' ---- Job 1: PrivavioINI ----
+    ' ---- PrivavioINI ----
     <Fact>
-    Public Sub Job1_Ini_WritesAndReadsBack_MissingKeyIsEmpty()
+    Public Sub Ini_WritesAndReadsBack_MissingKeyIsEmpty()
         Dim ini As New PrivavioINI(Path.Combine(Tmp, "test.ini"))
         ini.WriteString("Main", "Name", "Privavio")
         ini.WriteInteger("Main", "Count", 42)
@@ -58,18 +58,18 @@ Public Class LibraryTests
         Assert.Contains("Name=Privavio", File.ReadAllText(ini.FileName))
     End Sub
 
-    ' ---- Job 2: PrivavioLog.Handle ----
+    ' ---- PrivavioLog.Handle ----
     <Fact>
-    Public Sub Job2_LogHandle_WritesDatedLine()
+    Public Sub LogHandle_WritesDatedLine()
         PrivavioLog.Handle(New InvalidOperationException("boom"))
         Dim text As String = File.ReadAllText(Path.Combine(Tmp, "{22958}")) ' its name is a hidden string
         Assert.StartsWith(DateTime.Now.ToString().Substring(0, 8), text)
         Assert.Contains("{22988}System.InvalidOperationException: boom", text)
     End Sub
 
-    ' ---- Job 3: PrivavioFormStyles ----
+    ' ---- PrivavioFormStyles ----
     <Fact>
-    Public Sub Job3_FormStyles_LoadSaveFontStyle()
+    Public Sub FormStyles_LoadSaveFontStyle()
         Dim names = {"LibTestForm_FormWidth", "LibTestForm_FormHeight", "LibTestForm_FormLocationX", "LibTestForm_FormLocationY", "LibTestForm_FormState",
                      "LibTestFont_FontFamily", "LibTestFont_FontSize", "LibTestFont_FontStyle", "LibTestFont_FontCharSet", "Style", "Tint"}
         Dim cur = PrivavioSettings.sUser.Current, sz = PrivavioRegistry.ERegistryValueTypes.REG_SZ
@@ -123,7 +123,7 @@ Public Class LibraryTests
         End Try
     End Sub
 
-    ' ---- Job 4: PrivavioExclusions ----
+    ' ---- PrivavioExclusions ----
     Private Sub ResetExclusions()
         Reg.DeleteKeys(HKLM, smartyregistrysectionexceptions)
         Reg.DeleteKeys(HKLM, smartyregistrysectionfileexceptions)
@@ -131,7 +131,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub Job4_Exclusions_FirstRunDefaults_AddRemovePersist()
+    Public Sub Exclusions_FirstRunDefaults_AddRemovePersist()
         ResetExclusions()
         Try
             PrivavioExclusions.InitExclusions()
@@ -185,9 +185,9 @@ Public Class LibraryTests
         End Try
     End Sub
 
-    ' ---- Job 5: PrivavioFiles ----
+    ' ---- PrivavioFiles ----
     <Fact>
-    Public Sub Job5_Files_SizesAndFormatByteSize()
+    Public Sub Files_SizesAndFormatByteSize()
         Dim pf As New PrivavioFiles
         Dim f1 = MakeFile("d/a.bin", 100)
         MakeFile("d/sub/b.bin", 250)
@@ -207,7 +207,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub Job5_Files_NamesFoldersAndCheckString()
+    Public Sub Files_NamesFoldersAndCheckString()
         Dim pf As New PrivavioFiles
         Assert.Equal("file.txt", pf.GetFileName("/data/dir/file.txt"))
         Assert.Equal("file", pf.GetFileName("/data/dir/file.txt", True))
@@ -223,7 +223,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub Job5_Files_RemoveFileAndFolder_PlainAndShredded()
+    Public Sub Files_RemoveFileAndFolder_PlainAndShredded()
         Dim pf As New PrivavioFiles
         Dim a = MakeFile("r/a.bin", 10), b = MakeFile("r/b.bin", 10)
         Assert.True(pf.RemoveFile(a, False))
@@ -246,7 +246,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub Job5_Files_GetFilesFromDirectories()
+    Public Sub Files_GetFilesFromDirectories()
         Dim pf As New PrivavioFiles
         Dim f1 = MakeFile("g1/1.txt", 1), f2 = MakeFile("g1/deep/2.txt", 1), f3 = MakeFile("g2/3.txt", 1)
         MakeFile("g2/deep/4.txt", 1)
@@ -261,9 +261,9 @@ Public Class LibraryTests
         Assert.Null(pf.GetFilesFromDirectories(none))
     End Sub
 
-    ' ---- Job 6: PrivavioNet.DoINeedUpdate ----
+    ' ---- PrivavioNet.DoINeedUpdate ----
     <Fact>
-    Public Sub Job6_DoINeedUpdate_NoServer_FalseAndLogged()
+    Public Sub DoINeedUpdate_NoServer_FalseAndLogged()
         Assert.False(PrivavioNet.DoINeedUpdate())
         ' The server address is a hidden string, so the download fails and is logged.
         Assert.Equal("{23090}", PrivavioNet.updServer)
@@ -271,7 +271,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub Job6_DoINeedUpdate_ComparesVersionsPartByPart()
+    Public Sub DoINeedUpdate_ComparesVersionsPartByPart()
         ' Server address, INI names and keys and the version separator are hidden strings: their placeholders stand in.
         Dim appDir As String = Path.GetDirectoryName(GetType(PrivavioNet).Assembly.Location) ' the library's My.Application.Info.DirectoryPath
         Dim ini As New PrivavioINI(appDir & "{23296}")
@@ -294,9 +294,9 @@ Public Class LibraryTests
         End Try
     End Sub
 
-    ' ---- Job 7: PrivavioFile (003) ----
+    ' ---- PrivavioFile (003) ----
     <Fact>
-    Public Sub Job7_PrivavioFile_FolderAndFile()
+    Public Sub PrivavioFile_FolderAndFile()
         Dim f = MakeFile("pf/a.bin", 100)
         MakeFile("pf/sub/b.bin", 250)
         Dim folder As New PrivavioSecureDelete.PrivavioFile(Path.Combine(Tmp, "pf"))
@@ -316,9 +316,9 @@ Public Class LibraryTests
         Assert.False(Directory.Exists(Path.Combine(Tmp, "e")))
     End Sub
 
-    ' ---- Job 8: PrivavioShredd.ShredFile ----
+    ' ---- PrivavioShredd.ShredFile ----
     <Fact>
-    Public Sub Job8_ShredFile_OverwritesBeforeDelete()
+    Public Sub ShredFile_OverwritesBeforeDelete()
         Dim f = MakeFile("shred.bin", 70000)
         Dim link As String = Path.Combine(Tmp, "link.bin")
         ' A hard link keeps the file's data reachable after its name is deleted.

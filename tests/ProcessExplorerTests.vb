@@ -6,7 +6,7 @@ Imports ProcessExplorer
 Imports Xunit
 
 ''' <summary>
-''' Issue 4, jobs P1-P6: the process explorer's window driven through its own events and handlers.
+''' The process explorer's window driven through its own events and handlers.
 ''' </summary>
 Public Class ProcessExplorerTests
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
@@ -43,7 +43,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P1_WindowListsTheRunningProcessesWithEveryColumnAndTheCount()
+    Public Sub WindowListsTheRunningProcessesWithEveryColumnAndTheCount()
         Using f As ProcessExplorerForm = OpenForm()
             Dim self As Process = Process.GetCurrentProcess()
             Dim row As ListViewItem = f.listProcess.Items(KeyOf(self))
@@ -60,7 +60,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P1_OwnerColumnShowsTheAccountThatOwnsTheProcess()
+    Public Sub OwnerColumnShowsTheAccountThatOwnsTheProcess()
         Using f As ProcessExplorerForm = OpenForm(), other As Process = Process.Start("setpriv", "--reuid=nobody --regid=nogroup --clear-groups sleep 60")
             PumpUntil(Function() IO.File.ReadAllText("/proc/" & other.Id & "/comm").Trim() = "sleep")
             TickProcessTimer(f)
@@ -70,7 +70,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P2_TimerTickAddsAStartedProcessAndDropsAnEndedOne()
+    Public Sub TimerTickAddsAStartedProcessAndDropsAnEndedOne()
         Using f As ProcessExplorerForm = OpenForm(), child As Process = Process.Start("sleep", "60")
             Dim key As String = KeyOf(child)
             Assert.Null(f.listProcess.Items(key))
@@ -84,7 +84,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P3_EveryMenuItemDispatchesOnItsNameAndTerminateEndsTheSelectedProcess()
+    Public Sub EveryMenuItemDispatchesOnItsNameAndTerminateEndsTheSelectedProcess()
         Using f As ProcessExplorerForm = OpenForm(), child As Process = Process.Start("sleep", "60")
             TickProcessTimer(f)
             Dim items As New List(Of DevComponents.DotNetBar.ButtonItem)
@@ -119,7 +119,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P3_TerminateGoesOnPastASelectedProcessThatHasAlreadyEnded()
+    Public Sub TerminateGoesOnPastASelectedProcessThatHasAlreadyEnded()
         Using f As ProcessExplorerForm = OpenForm(), ended As Process = Process.Start("sleep", "60"),
               running As Process = Process.Start("tail", "--pid=" & Process.GetCurrentProcess().Id & " -f /dev/null")
             TickProcessTimer(f)
@@ -157,7 +157,7 @@ Public Class ProcessExplorerTests
     End Function
 
     <Fact>
-    Public Sub P4_ActivatingARowOfAProcessWithoutAWindowShowsTheNoUserInterfaceMessage()
+    Public Sub ActivatingARowOfAProcessWithoutAWindowShowsTheNoUserInterfaceMessage()
         Using f As ProcessExplorerForm = OpenForm(), child As Process = Process.Start("sleep", "60")
             TickProcessTimer(f)
             SelectOnly(f, KeyOf(child))
@@ -169,7 +169,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P4_RowWithThePathPlaceholderIsSkipped()
+    Public Sub RowWithThePathPlaceholderIsSkipped()
         Using f As ProcessExplorerForm = OpenForm()
             SelectOnly(f, KeyOf(Process.GetCurrentProcess()))
             f.listProcess.SelectedItems(0).SubItems(5).Text = PrivavioLang.lang.GetValue("pidProcNoFile", "(no file name)")
@@ -178,7 +178,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P5_SelectionAndMouseUpEnableAndDisableTheButtons()
+    Public Sub SelectionAndMouseUpEnableAndDisableTheButtons()
         Using f As ProcessExplorerForm = OpenForm(), child As Process = Process.Start("sleep", "60")
             TickProcessTimer(f)
             Dim buttons = {f.buttonTerminate, f.buttonAdvanced, f.buttonSearchOnline, f.buttonCopy}
@@ -199,7 +199,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P5_AdvancedIsOffWhenTheRowsPathDoesNotExist()
+    Public Sub AdvancedIsOffWhenTheRowsPathDoesNotExist()
         Using f As ProcessExplorerForm = OpenForm()
             SelectOnly(f, KeyOf(Process.GetCurrentProcess()))
             f.listProcess.SelectedItems(0).SubItems(5).Text = "/nonexistent/program"
@@ -210,7 +210,7 @@ Public Class ProcessExplorerTests
     End Sub
 
     <Fact>
-    Public Sub P6_ClosingTheWindowStoresItsSetting()
+    Public Sub ClosingTheWindowStoresItsSetting()
         PrivavioSettings.SetPrivavioSetting(PrivavioSettings.sUser.CurrentUser, "{9964}", "before", PrivavioRegistry.ERegistryValueTypes.REG_SZ)
         Using f As ProcessExplorerForm = OpenForm()
             f.Close()

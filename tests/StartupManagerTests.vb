@@ -9,7 +9,7 @@ Imports StartupManagerUI
 Imports Xunit
 Imports Node = DevComponents.AdvTree.Node
 
-''' <summary>Jobs S1-S9 of the startup manager (004), driven through its own window and dialog.</summary>
+''' <summary>The startup manager (004), driven through its own window and dialog.</summary>
 Public Class StartupManagerTests
 
     Private Const Winlogon As String = "Software\Microsoft\Windows NT\CurrentVersion\Winlogon"
@@ -89,7 +89,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S1_WindowOpensWithTreeColumnsGroupsAndFirstNodeLoaded()
+    Public Sub WindowOpensWithTreeColumnsGroupsAndFirstNodeLoaded()
         Try
             Dim f As StartupForm = OpenForm()
             Dim app As Object = Activator.CreateInstance(GetType(StartupForm).Assembly.GetType("My.MyApplication"), True)
@@ -107,7 +107,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S4_EditOfAnAllFilesContextEntryReadsItsCommand()
+    Public Sub EditOfAnAllFilesContextEntryReadsItsCommand()
         Registry.LocalMachine.CreateSubKey("*\shell\S4Cmd\command").SetValue("", "/opt/s4.exe")
         Try
             Using d As New AddStartupForm With {.IsEditMode = True, .StartupKind = "SENDTO_SYSTEM_SHELL_OPTIONS", .RegistryPath = "*\shell\", .ItemName = "S4Cmd"}
@@ -120,7 +120,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S4_AFailedEditLeavesTheFormRecordingChecksIn32BitMode()
+    Public Sub AFailedEditLeavesTheFormRecordingChecksIn32BitMode()
         Try
             Dim f As StartupForm = OpenForm()
             ' No colon after the name, so the edit throws after the row's group switched 64-bit mode on.
@@ -138,7 +138,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S7_StartOfAMissingTargetIsLoggedAndRestoresTheCursor()
+    Public Sub StartOfAMissingTargetIsLoggedAndRestoresTheCursor()
         Dim log As String = Path.GetFullPath("{22958}")
         Dim before As Integer = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
         Try
@@ -153,7 +153,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S2_WinlogonValueIsListedAtStartAndOnATreeNodeClick()
+    Public Sub WinlogonValueIsListedAtStartAndOnATreeNodeClick()
         Registry.CurrentUser.CreateSubKey(Winlogon).SetValue("S2Start", "/no/such/start.exe")
         Try
             Dim f As StartupForm = OpenForm()
@@ -170,7 +170,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S2_RunKeyNodeListsWinlogonValuesAndStopsAtTheRefusedGuards()
+    Public Sub RunKeyNodeListsWinlogonValuesAndStopsAtTheRefusedGuards()
         Const run As String = "Software\Microsoft\Windows\CurrentVersion\Run"
         Registry.CurrentUser.CreateSubKey(Winlogon).SetValue("S2Shell", "/no/such/shell.exe")
         Registry.CurrentUser.CreateSubKey(run).SetValue("S2Run", "/no/such/run.exe")
@@ -204,7 +204,7 @@ Public Class StartupManagerTests
     End Function
 
     <Fact>
-    Public Sub S3_AddWithContextMenuTargetWritesTheValueAndStopsAtTheGuard()
+    Public Sub AddWithContextMenuTargetWritesTheValueAndStopsAtTheGuard()
         Try
             Dim f As StartupForm = OpenForm()
             Dim dlg = AddDialog(f, Sub(d)
@@ -225,7 +225,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S3_AddWithStartupFolderTargetLogsTheShortcutErrorAndIsNotSaved()
+    Public Sub AddWithStartupFolderTargetLogsTheShortcutErrorAndIsNotSaved()
         Dim log As String = Path.GetFullPath("{22958}")
         Dim before As Integer = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
         Try
@@ -250,7 +250,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S3_BrowseFillsThePathAndTheNameFromVersionInfo()
+    Public Sub BrowseFillsThePathAndTheNameFromVersionInfo()
         Dim exe As String = GetType(StartupForm).Assembly.Location
         Try
             Dim f As StartupForm = OpenForm()
@@ -281,7 +281,7 @@ Public Class StartupManagerTests
     End Function
 
     <Fact>
-    Public Sub S3_CancelClosesTheDialogWithoutSaving()
+    Public Sub CancelClosesTheDialogWithoutSaving()
         Try
             Dim f As StartupForm = OpenForm()
             Dim dlg = AddDialog(f, Sub(d)
@@ -298,7 +298,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S4_EditOpensTheDialogInEditModeForTheSelectedRow()
+    Public Sub EditOpensTheDialogInEditModeForTheSelectedRow()
         Try
             Dim f As StartupForm = OpenForm()
             AddRow(f, "other", "Other", "o", "o", "o")
@@ -318,7 +318,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S4_EditOfAStartupFolderRowPassesFolderKindAndPath()
+    Public Sub EditOfAStartupFolderRowPassesFolderKindAndPath()
         Try
             Dim f As StartupForm = OpenForm()
             AddRow(f, "userstarts_Notes:(HKCU)", "Notes", "Notes.lnk", "Co", "/opt/notes").Selected = True
@@ -335,7 +335,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S5_DeleteAsksThenRemovesTheRowsByTheirHiddenMarkers()
+    Public Sub DeleteAsksThenRemovesTheRowsByTheirHiddenMarkers()
         Const key As String = "{5432}"
         Registry.CurrentUser.CreateSubKey(key).SetValue("5368}", "x")
         Try
@@ -363,7 +363,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S5_DeleteAnsweredNoKeepsEverything()
+    Public Sub DeleteAnsweredNoKeepsEverything()
         Try
             Dim f As StartupForm = OpenForm()
             AddRow(f, "{5368}{5374}{6606}", "File", "1", "2", "3").Selected = True
@@ -377,7 +377,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S6_SaveStopsAtItsRefusedGuard()
+    Public Sub SaveStopsAtItsRefusedGuard()
         Try
             Dim f As StartupForm = OpenForm()
             Dim row As ListViewItem = AddRow(f, "row", "Row", "1", "2", "3")
@@ -394,7 +394,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S7_StartLaunchesTheSelectedRowsTarget()
+    Public Sub StartLaunchesTheSelectedRowsTarget()
         Dim marker As String = Path.Combine(Path.GetTempPath(), "s7_" & Guid.NewGuid().ToString("N"))
         Try
             Dim f As StartupForm = OpenForm()
@@ -408,7 +408,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S8_CopyAllPutsTheSelectedRowsTabSeparated()
+    Public Sub CopyAllPutsTheSelectedRowsTabSeparated()
         Try
             Dim f As StartupForm = OpenForm()
             AddRow(f, "a", "A", "a1", "a2", "a3").Selected = True
@@ -422,7 +422,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S8_EachCopyColumnPutsThatColumnOfTheSelectedRows()
+    Public Sub EachCopyColumnPutsThatColumnOfTheSelectedRows()
         Try
             Dim f As StartupForm = OpenForm()
             AddRow(f, "a", "A", "a1", "a2", "a3").Selected = True
@@ -439,7 +439,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S9_RefreshReloadsTheCurrentNode()
+    Public Sub RefreshReloadsTheCurrentNode()
         Try
             Dim f As StartupForm = OpenForm()
             AddRow(f, "a", "A", "1", "2", "3")
@@ -452,7 +452,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S9_ButtonTimerEnablesDeleteCopyForAnySelectionAndEditStartForOne()
+    Public Sub ButtonTimerEnablesDeleteCopyForAnySelectionAndEditStartForOne()
         Try
             Dim f As StartupForm = OpenForm()
             Dim a = AddRow(f, "a", "A", "1", "2", "3")
@@ -480,7 +480,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S9_ClosingStopsAtSaveFormStatesRefusedGuard()
+    Public Sub ClosingStopsAtSaveFormStatesRefusedGuard()
         Dim f As StartupForm = OpenForm()
         Dim closing As Boolean
         AddHandler f.FormClosing, Sub() closing = True
@@ -493,12 +493,12 @@ Public Class StartupManagerTests
 
     ''' <summary>Exit ends the whole process, so it runs in a child xunit run of this same test.</summary>
     <Fact>
-    Public Sub S9_ExitEndsTheProgram()
+    Public Sub ExitEndsTheProgram()
         If Environment.GetEnvironmentVariable("STARTUP_MANAGER_EXIT_CHILD") = "1" Then
             Click(OpenForm().buttonExit)
             Return
         End If
-        Dim psi As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" -noshadow -method Tests.StartupManagerTests.S9_ExitEndsTheProgram", Environment.GetCommandLineArgs()(0), GetType(StartupManagerTests).Assembly.Location)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim psi As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" -noshadow -method Tests.StartupManagerTests.ExitEndsTheProgram", Environment.GetCommandLineArgs()(0), GetType(StartupManagerTests).Assembly.Location)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         psi.EnvironmentVariables("STARTUP_MANAGER_EXIT_CHILD") = "1"
         Using p As Process = Process.Start(psi)
             Dim output As String = p.StandardOutput.ReadToEnd()
@@ -510,7 +510,7 @@ Public Class StartupManagerTests
     End Sub
 
     <Fact>
-    Public Sub S2_WinlogonRowShowsCompanyAndPathUnderTheirHeaders()
+    Public Sub WinlogonRowShowsCompanyAndPathUnderTheirHeaders()
         Dim ini As String = Path.Combine(Path.GetTempPath(), "s2cols_" & Guid.NewGuid().ToString("N") & ".ini")
         File.WriteAllText(ini, "[colCompany]" & vbCrLf & "Company=Company" & vbCrLf & "[colPath]" & vbCrLf & "Path=Path" & vbCrLf & "[Unknown]" & vbCrLf & "Unknown=Unknown" & vbCrLf)
         PrivavioLang.lang.INIFile = ini

@@ -9,7 +9,7 @@ Imports PrivavioLibrary
 Imports PrivavioUpdate
 Imports Xunit
 
-''' <summary>Jobs of the updater (005): check (U1), download/unpack/hand over (U2), links (U3), Cancel.</summary>
+''' <summary>The updater (005): check, download/unpack/hand over, links, Cancel.</summary>
 Public Class UpdaterTests
 
     Private Shared ReadOnly NL As String = Environment.NewLine
@@ -63,7 +63,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub U1_WindowPressesUpdateItselfAndCheckEndsInTheErrorBranch()
+    Public Sub WindowPressesUpdateItselfAndCheckEndsInTheErrorBranch()
         ResetNet()
         Using f As New frmUpdate
             f.Show()
@@ -83,7 +83,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub U1_CheckShowsTheStoredErrorThenTheNoUpdateText()
+    Public Sub CheckShowsTheStoredErrorThenTheNoUpdateText()
         ResetNet()
         Using f As New frmUpdate
             Try
@@ -106,7 +106,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub U2_DownloaderRaisesSizeProgressAndCompleteOrFailedOnTheCallersThread()
+    Public Sub DownloaderRaisesSizeProgressAndCompleteOrFailedOnTheCallersThread()
         Dim body(99999) As Byte
         Call New Random(5).NextBytes(body)
         Dim url As String = Nothing
@@ -152,7 +152,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub U2_FormDownloadsTheZipFromTheLocalServerAndUnpacksIt()
+    Public Sub FormDownloadsTheZipFromTheLocalServerAndUnpacksIt()
         Dim src As String = Path.Combine(Path.GetTempPath(), "u2src" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(src)
         File.WriteAllText(Path.Combine(src, "u2_definitions.txt"), "new definitions")
@@ -188,7 +188,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub U2_ABrokenZipEndsInTheUnpackErrorBranch()
+    Public Sub ABrokenZipEndsInTheUnpackErrorBranch()
         Dim zipPath As String = Path.Combine(AppDir, "definitions.zip")
         File.WriteAllText(zipPath, "not a zip")
         Try
@@ -213,7 +213,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub U2_HandOverRunsTheUpdateProgramAndWaitsForIt()
+    Public Sub HandOverRunsTheUpdateProgramAndWaitsForIt()
         ResetNet()
         Dim program As String = Path.Combine(AppDir, "Update.exe")
         WriteProgram(program)
@@ -242,7 +242,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub U3_LinkClickGoesThroughExecuteLinkToShellExecute()
+    Public Sub LinkClickGoesThroughExecuteLinkToShellExecute()
         Dim log As String = Licensing.LicenseManager.DecryptString(22958)
         Dim before As String = If(File.Exists(log), File.ReadAllText(log), "")
         Using f As New frmUpdate
