@@ -22,14 +22,14 @@ Partial Friend Class StartupForm
             ' switch it off only if this method was the one that switched it on.
             x64BitMode = Not PrivavioLibrary.Privavio64bit.x64BitMode
             Try
-                Dim ComTemp As Object
+                Dim value As Object
                 If HideGroup.Contains(StringTable.GetValue(9628)) Then
                     If Use64BitRegistry = True AndAlso Not PrivavioLibrary.Privavio64bit.x64BitMode Then
                         PrivavioLibrary.Privavio64bit.x64BitMode = True
                     End If
                     ' Read, write, then delete: if the write throws, the hidden entry is still
                     ' in place.
-                    ComTemp = Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, HideGroup & StringTable.GetValue(9670) & FileName, StringTable.GetValue(9676))
+                    value = Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, HideGroup & StringTable.GetValue(9670) & FileName, StringTable.GetValue(9676))
                     If Use64BitRegistry = True Then
                         ' Restored before SetRegValue, so the write goes through the view
                         ' that was active on entry, not the forced 64-bit one.
@@ -38,15 +38,15 @@ Partial Friend Class StartupForm
                         End If
                     End If
 
-                    Registry.SetRegValue(RootKey, RegName, FileName, ComTemp, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+                    Registry.SetRegValue(RootKey, RegName, FileName, value, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
                     ' This branch removes a whole key, not a single value as the Else branch does,
                     ' so anything else stored under it goes too. It goes through the forced 64-bit
                     ' view it was read from.
                     If Use64BitRegistry = True Then PrivavioLibrary.Privavio64bit.x64BitMode = True
                     Registry.DeleteKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, HideGroup & StringTable.GetValue(9694) & FileName)
                 Else
-                    ComTemp = Registry.GetRegValue(RootKey, HideGroup, FileName)
-                    Registry.SetRegValue(RootKey, RegName, FileName, ComTemp, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
+                    value = Registry.GetRegValue(RootKey, HideGroup, FileName)
+                    Registry.SetRegValue(RootKey, RegName, FileName, value, PrivavioRegistry.ERegistryValueTypes.REG_SZ)
                     Registry.DeleteValue(RootKey, HideGroup, FileName)
                 End If
             Catch ex As Exception
@@ -108,9 +108,9 @@ Partial Friend Class StartupForm
                 Dim ItemName As String = ""
                 Dim sKey As String = ""
                 Dim AppName As String = ""
-                Dim String2 As String = ""
+                Dim location As String = ""
                 Dim myicon As String
-                Dim ReadOnly1 As Boolean = False
+                Dim noIcon As Boolean = False
                 Dim FileName As String = ""
                 Dim AppCompany As String = ""
                 Dim FileRunBefore As String = ""
@@ -127,20 +127,20 @@ Partial Friend Class StartupForm
                             nodeID = CType(keyName, String)
                             Command = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(9812) & nodeID, StringTable.GetValue(9818)), String)
                             ItemName = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(9836) & nodeID, StringTable.GetValue(9842)), String)
-                            String2 = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(9854) & nodeID, StringTable.GetValue(9860)), String)
-                            If txtRunFile = String2 Then
+                            location = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(9854) & nodeID, StringTable.GetValue(9860)), String)
+                            If txtRunFile = location Then
 
                                 ' A match with this location sends the entry to the common startup
                                 ' folder. Every other match goes to the per-user startup folder.
-                                If LCase(String2) = StringTable.GetValue(9880) = True Then
-                                    String2 = Folders.CommonStartUp
+                                If LCase(location) = StringTable.GetValue(9880) = True Then
+                                    location = Folders.CommonStartUp
                                     FileName = StringTable.GetValue(9912)
                                 Else
-                                    String2 = Folders.StartUp
+                                    location = Folders.StartUp
                                     FileName = StringTable.GetValue(9926)
                                 End If
                                 FileRunBefore = FileManager.GetPFile(Command, 0)
-                                ReadOnly1 = False
+                                noIcon = False
                                 intIconLarge = 0
                                 intIconSmall = 0
                                 ' ExtractIconEx writes icon handles into the two Integers. Both
@@ -155,7 +155,7 @@ Partial Friend Class StartupForm
                                     ListItems.AddIcon(ItemName, System.Drawing.Icon.FromHandle(New System.IntPtr(intIconLarge)), System.Drawing.Icon.FromHandle(New System.IntPtr(intIconSmall)))
                                 Else
                                     myicon = StringTable.GetValue(9938)
-                                    ReadOnly1 = True
+                                    noIcon = True
                                 End If
 
                                 If FileRunBefore Is Nothing = False Then
@@ -230,21 +230,21 @@ Partial Friend Class StartupForm
                 Dim nodeID As String
                 Dim sKey As String
                 Dim AppName As String
-                Dim String2 As String
+                Dim location As String
                 Dim myicon As String
-                Dim ReadOnly1 As Boolean
+                Dim noIcon As Boolean
                 Dim AppCompany As String
                 Dim FileRunBefore As String
                 Dim intIconLarge As Integer
                 Dim intIconSmall As Integer
                 nodeID = ""
-                String2 = ""
+                location = ""
                 Command = ""
                 sKey = ""
                 FileRunBefore = ""
                 AppName = ""
                 AppCompany = ""
-                ReadOnly1 = False
+                noIcon = False
                 GlobalCounter += 1
                 sKey = StringTable.GetValue(10076)
                 regsArray = Registry.EnumRegKeys(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey, 0)
@@ -257,12 +257,12 @@ Partial Friend Class StartupForm
                         If (keyName Is Nothing) = False Then
                             nodeID = CType(keyName, String)
                             Command = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(10182) & nodeID, StringTable.GetValue(10188)), String)
-                            String2 = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(10206) & nodeID, StringTable.GetValue(10212)), String)
+                            location = CType(Registry.GetRegValue(PrivavioRegistry.ERegistryClassConstants.HKEY_LOCAL_MACHINE, sKey & StringTable.GetValue(10206) & nodeID, StringTable.GetValue(10212)), String)
                             ' This uses Contains, not equality as the shortcut loader does. A
                             ' subkey with no stored location (Nothing or empty) matches nothing.
-                            If String2 <> "" AndAlso txtRunFile.Contains(String2) Then
+                            If location <> "" AndAlso txtRunFile.Contains(location) Then
                                 FileRunBefore = FileManager.GetPFile(Command, 0)
-                                ReadOnly1 = False
+                                noIcon = False
                                 intIconLarge = 0
                                 intIconSmall = 0
                                 PrivavioLibrary.PrivavioFiles.ExtractIconEx(FileRunBefore, 0, intIconLarge, intIconSmall, 1)
@@ -272,7 +272,7 @@ Partial Friend Class StartupForm
                                     myicon = nodeID
                                 Else
                                     myicon = StringTable.GetValue(10224)
-                                    ReadOnly1 = True
+                                    noIcon = True
                                 End If
 
                                 If FileRunBefore Is Nothing = False Then
@@ -294,16 +294,16 @@ Partial Friend Class StartupForm
                                     AppName = nodeID
                                     AppCompany = PrivavioLibrary.PrivavioLang.lang.GetValue(StringTable.GetValue(10258), StringTable.GetValue(10278))
                                 End If
-                                ' String2 is wrapped here, before it goes into the item key and
+                                ' The location is wrapped here, before it goes into the item key and
                                 ' the group test below. The test compares against the wrapped
                                 ' form.
-                                String2 = StringTable.GetValue(10286) & String2 & StringTable.GetValue(10292)
+                                location = StringTable.GetValue(10286) & location & StringTable.GetValue(10292)
                                 ' CStr(GlobalCounter) makes item keys differ when the same name
                                 ' appears under several subkeys.
-                                pnode = ListItems.Items.Add(StringTable.GetValue(10298) & nodeID & StringTable.GetValue(10364) & String2 & Loc & CStr(GlobalCounter), AppName, myicon)
+                                pnode = ListItems.Items.Add(StringTable.GetValue(10298) & nodeID & StringTable.GetValue(10364) & location & Loc & CStr(GlobalCounter), AppName, myicon)
                                 pnode.ImageKey = myicon
 
-                                If String2 = StringTable.GetValue(10370) Then
+                                If location = StringTable.GetValue(10370) Then
                                     If PrivavioLibrary.Privavio64bit.x64BitMode Then
                                         pnode.Group = Group64Primary
                                     Else
@@ -341,7 +341,7 @@ Partial Friend Class StartupForm
             Dim pnode As System.Windows.Forms.ListViewItem
             Dim AppName As String
             Dim FileRunBefore As String
-            Dim ReadOnly1 As Boolean
+            Dim noIcon As Boolean
             Dim FileName As String
             Dim AppCompany As String
             Dim intIconLarge As Integer
@@ -355,7 +355,7 @@ Partial Friend Class StartupForm
                 FileRunBefore = ""
                 AppName = ""
                 AppCompany = ""
-                ReadOnly1 = False
+                noIcon = False
                 FileName = ""
 
                 CheckRegistry = CType(Registry.GetRegValue(RootKey, key, Name), String)
@@ -369,19 +369,19 @@ Partial Friend Class StartupForm
                 ' The executable path comes from the cleaned command line, so icon and version
                 ' info are read from the file itself, not from the raw value.
                 FileRunBefore = FileManager.GetPFile(CheckRegistry, 0)
-                ReadOnly1 = False
+                noIcon = False
                 intIconLarge = 0
                 intIconSmall = 0
                 PrivavioLibrary.PrivavioFiles.ExtractIconEx(FileRunBefore, 0, intIconLarge, intIconSmall, 1)
                 ' The icon is stored under the value name, and that name becomes the item's image
-                ' key. Otherwise a fallback key is used, and ReadOnly1 is set.
+                ' key. Otherwise a fallback key is used, and noIcon is set.
                 If intIconLarge > 0 And intIconSmall > 0 Then
                     _iconCount = _iconCount + 1
                     ListItems.AddIcon(Name, System.Drawing.Icon.FromHandle(New System.IntPtr(intIconLarge)), System.Drawing.Icon.FromHandle(New System.IntPtr(intIconSmall)))
                     FileName = Name
                 Else
                     FileName = StringTable.GetValue(10398)
-                    ReadOnly1 = True
+                    noIcon = True
                 End If
 
                 If FileRunBefore Is Nothing = False Then
