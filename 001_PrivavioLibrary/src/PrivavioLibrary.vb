@@ -147,7 +147,7 @@ Public Module PrivavioLang
 
     End Sub
 
-    Public Sub LoadFontChar(ByRef xf As Form, ByRef char_Renamed As Short)
+    Public Sub LoadFontChar(ByRef xf As Form, ByRef fontChar As Short)
 
     End Sub
 
