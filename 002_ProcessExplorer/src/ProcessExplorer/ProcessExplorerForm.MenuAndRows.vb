@@ -185,8 +185,8 @@ Partial Friend Class ProcessExplorerForm
             Dim strFilePath As String = ""
             Dim _description As String = ""
             Dim itemName As String = ""
-            Dim fileSize As String = ""
-            Dim pid As String = ""
+            Dim memorySize As String = ""
+            Dim location As String = ""
 
             Try
                 ' MainModule can throw for processes that cannot be opened. The path then becomes
@@ -248,26 +248,26 @@ Partial Friend Class ProcessExplorerForm
                 Me.ctreeProcess.Nodes(0).Nodes.Add(itemKey, I.ProcessName(), itemIcon.ToString())
             End If
 
-            fileSize = I.MemorySize()
+            memorySize = I.MemorySize()
 
-            pid = I.GetLocation().Path.ToString()
+            location = I.GetLocation().Path.ToString()
 
             ' Parentheses are stripped so that CDbl below can parse the size. If CDbl fails, the
             ' Catch logs the exception and the key is not recorded.
-            If InStr(fileSize, "(") > 0 Then
-                fileSize = Replace(fileSize, "(", "")
+            If InStr(memorySize, "(") > 0 Then
+                memorySize = Replace(memorySize, "(", "")
             End If
 
-            If InStr(fileSize, ")") > 0 Then
-                fileSize = Replace(fileSize, ")", "")
+            If InStr(memorySize, ")") > 0 Then
+                memorySize = Replace(memorySize, ")", "")
             End If
 
-            If InStr(pid, "(") > 0 Then
-                pid = Replace(pid, "(", "")
+            If InStr(location, "(") > 0 Then
+                location = Replace(location, "(", "")
             End If
 
-            If InStr(pid, ")") > 0 Then
-                pid = Replace(pid, ")", "")
+            If InStr(location, ")") > 0 Then
+                location = Replace(location, ")", "")
             End If
 
             ' The subitem order is 1 PID, 2 parent PID, 3 owner, 4 description, 5 path, 6 size, 7
@@ -279,7 +279,7 @@ Partial Friend Class ProcessExplorerForm
             itemAdd.SubItems.Add(itemName)
             itemAdd.SubItems.Add(_description)
             itemAdd.SubItems.Add(strFilePath)
-            itemAdd.SubItems.Add(fileUtils.FormatByteSize(CDbl(fileSize)))
+            itemAdd.SubItems.Add(fileUtils.FormatByteSize(CDbl(memorySize)))
 
             ' A start time in the year 1901 or earlier (none read) is shown as unknown.
             If _CreationTime.Year > 1901 Then
