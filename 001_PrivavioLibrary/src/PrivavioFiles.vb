@@ -213,18 +213,18 @@ Public Class PrivavioFiles
             Dim i As Short
             Dim cnt As Short
 
-            Dim settings As Collection
-            settings = New Collection
-            Dim category As Object
-            For Each category In Split(Mid(Path, 4), PrivavioXor.GetString("cw=="))
-                settings.Add(category)
-            Next category
-            For i = settings.Count To 1 Step -1
+            Dim segments As Collection
+            segments = New Collection
+            Dim segment As Object
+            For Each segment In Split(Mid(Path, 4), PrivavioXor.GetString("cw=="))
+                segments.Add(segment)
+            Next segment
+            For i = segments.Count To 1 Step -1
                 cnt = cnt + 1
-                folder = settings(i)
+                folder = segments(i)
                 If cnt = FolderNum Then Exit For
             Next i
-            settings.Clear()
+            segments.Clear()
 
             Return folder
         Catch ex As Exception
